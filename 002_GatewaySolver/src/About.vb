@@ -35,7 +35,7 @@ Public Class About
 
     Private Sub OpenLicence(sender As Object, e As EventArgs) Handles cmdRegistration.Click
         ' A form shown with ShowDialog is not disposed on close, so Using releases it.
-        Using accountWindow As New MyAccount
+        Using accountWindow As New MyAccount(ReleaseConfiguration.IsPreview, AddressOf LocalProfile.LicenceWorkstation, Function(code) Globals.OpenURL(LocalProfile.AccountLookupAddress(code)))
             accountWindow.ShowDialog(Me)
         End Using
     End Sub

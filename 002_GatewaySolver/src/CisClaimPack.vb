@@ -72,7 +72,7 @@ Public Class CisClaimPack
             Dim reviewedMonths As Integer
             Dim dueMonths As Integer
             Dim missingActuals As Integer
-            For month = 0 To ledger.Count - 1
+            For month As Integer = 0 To ledger.Count - 1
                 ' G is the amount set off in each month. Its sum is compared with total deductions
                 ' on the unrelieved-balance line.
                 setOff += ledger(month).G

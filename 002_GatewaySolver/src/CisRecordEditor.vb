@@ -324,7 +324,7 @@ Public MustInherit Class CisRecordEditor
                 For Each grid In {receivedGrid, payrollGrid, ledgerGrid, evidenceGrid}
                     grid.Rows.Clear()
                 Next
-                For Each check In {filed, contractor, accounts, agreement}
+                For Each check As CheckBox In {filed, contractor, accounts, agreement}
                     check.Checked = False
                 Next
                 exceptionChoice.SelectedIndex = 0
@@ -379,7 +379,7 @@ Public MustInherit Class CisRecordEditor
             ledgerGrid.Rows.Clear()
             ' Twelve payroll rows are always built, even for applicants whose payroll tab is
             ' hidden, because ReadRecord reads rows 0 to 11 for every record.
-            For month = 0 To 11
+            For month As Integer = 0 To 11
                 Dim ending = book.MonthEnd(month + 1)
                 Dim monthLabel = ending.ToString("d MMM yyyy", Globalization.CultureInfo.GetCultureInfo("en-GB"))
                 monthColumn.Items.Add(monthLabel)
@@ -463,7 +463,7 @@ Public MustInherit Class CisRecordEditor
             If edited.Kind = "Partner" Then payment.Share = CisYearBook.Money(Cell(row, "Share"), "agreed partner share")
             edited.Payments.Add(payment)
         Next
-        For month = 0 To 11
+        For month As Integer = 0 To 11
             Dim row = payrollGrid.Rows(month)
             Dim pay = edited.Payroll(month)
             pay.NetTax = CisYearBook.Money(Cell(row, "A"), "net tax")
@@ -503,7 +503,7 @@ Public MustInherit Class CisRecordEditor
         ' stays empty and Guard shows the error.
         ledgerGrid.Rows.Clear()
         Dim worksheet = ReadRecord().Calculate()
-        For Each month In worksheet
+        For Each month As CisLedgerMonth In worksheet
             ledgerGrid.Rows.Add(month.Ending.ToString("d MMM yyyy", Globalization.CultureInfo.GetCultureInfo("en-GB")), PoundsText(month.A), PoundsText(month.B), PoundsText(month.C), PoundsText(month.D), PoundsText(month.E), PoundsText(month.F), PoundsText(month.G), PoundsText(month.H), PoundsText(month.I), PoundsText(month.J), PoundsText(month.K), PoundsText(month.Ytd), If(month.Variance.HasValue, PoundsText(month.Variance.GetValueOrDefault()), ""), If(month.PaidVariance.HasValue, PoundsText(month.PaidVariance.GetValueOrDefault()), ""))
         Next
         ' Item 11 is the twelfth and last month. The set-off figure is its Ytd less its unused H.

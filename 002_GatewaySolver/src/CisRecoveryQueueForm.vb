@@ -21,7 +21,7 @@ Friend NotInheritable Class CisRecoveryQueueForm
         ' Called before the queue is contacted. ContinueFiling calls it again just before
         ' returning OK.
         ReturnHistory.RequireAvailableForSend(directory, record)
-        Using form As New CisRecoveryQueueForm(record, directory, True, New CisRecoveryQueue())
+        Using form As New CisRecoveryQueueForm(record, directory, True, New CisRecoveryQueue(AddressOf HMRC_ListMessages.DeliverRequest, Function() ReleaseConfiguration.VendorId))
             If form.LoadList() Then Return True
             Return form.ShowDialog(owner) = DialogResult.OK
         End Using

@@ -72,7 +72,7 @@ Friend Class CisStatementPayment
             Throw New InvalidDataException("The stored return does not agree with the selected contractor and tax month.")
         End If
         Dim payments As New List(Of CisStatementPayment)
-        For Each monthly In ReturnHistory.Rows(record)
+        For Each monthly As XElement In ReturnHistory.Rows(record)
             Dim name = monthly.Element(ReturnHistory.Cis + "Name")
             ' Joins the text of every child of Name with single spaces, in document order; a row
             ' with no Name element gets an empty personal name.

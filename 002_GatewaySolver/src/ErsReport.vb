@@ -70,7 +70,7 @@ Module ErsReport
             End Select
         Catch ex As InvalidDataException
             report.Errors.Add("The workbook could not be read. Use a complete, unencrypted HMRC ODS template.")
-        Catch ex As Xml.XmlException
+        Catch ex As XmlException
             report.Errors.Add("The workbook contains unreadable XML. Save a fresh copy of the HMRC ODS template.")
         Catch ex As OverflowException
             report.Errors.Add("The workbook's row or column counts are invalid.")
@@ -130,7 +130,7 @@ Module ErsReport
             For Each sheet In root.Elements(TableNs + "table").ToLookup(Function(t) CStr(t.Attribute(TableNs + "name")), StringComparer.Ordinal)
                 If Not expected.ContainsKey(sheet.Key) Then report.Errors.Add("Unexpected worksheet '" & sheet.Key & "' for this scheme and template version.")
             Next
-            For Each layout In expected
+            For Each layout As KeyValuePair(Of String, XElement) In expected
                 Dim matches = root.Elements(TableNs + "table").Where(
                     Function(t) String.Equals(CStr(t.Attribute(TableNs + "name")), layout.Key, StringComparison.Ordinal)).ToArray
                 ' With zero copies or several copies of a sheet, that sheet is not checked at all.

@@ -3,7 +3,7 @@ Imports System.Xml
 Imports System.Text
 Imports System.Security.Cryptography
 Imports System.Reflection
-Imports QuabeLio.GaldeVik
+Imports QuabeLio.ESS_Generic
 Imports System.Text.RegularExpressions
 Imports System.Globalization
 Imports System.Xml.Linq
@@ -368,6 +368,12 @@ Public Module Globals
         HMRC_PAYE_RTI_FPS
         HMRC_PAYE_RTI_EAS
         HMRC_PAYE_RTI_EPS
+        CISSubcontractor
+        EmpDeclaration
+        StarterDeclaration
+        HMRC_PAYE_TSCoC_1_0
+        HMRC_PAYE_RTI_NVR
+        HMRC_PAYE_EPSCoC_2015_16
     End Enum
 
     ''' <summary>
@@ -447,7 +453,7 @@ Public Module Globals
     ''' DialogResult. Both pairs of enums share numeric values: OKCancel is 1 in each, and a Cancel
     ''' click returns 2, which is DialogResult.Cancel.
     ''' </summary>
-    Public Function MessageBox(ByVal Message As String, ByVal Caption As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OKCancel, Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.None) As DialogResult
+    Public Function ShowMessageBox(ByVal Message As String, ByVal Caption As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OKCancel, Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.None) As DialogResult
         Return MsgBox(Message, CType(Buttons, MsgBoxStyle), Caption)
     End Function
 
@@ -603,7 +609,7 @@ Public Module Globals
                 'write to file, dont append
 
             Catch exp As System.IO.IOException
-                MessageBox("Unable to write to file " & dlgSave.FileName & ControlChars.CrLf & ControlChars.CrLf _
+                ShowMessageBox("Unable to write to file " & dlgSave.FileName & ControlChars.CrLf & ControlChars.CrLf _
                 & "Perhaps the file is in use? Please close down any applications already using this file and try again" & vbCrLf & exp.ToString(), "Unable to write to file", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch ex As Exception
                 ShowError(ex)

@@ -150,7 +150,7 @@ Friend Module HmrcQueue
                 .DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing, .MaxCharactersInDocument = 4194304
             }
             Using reader = New IO.StringReader(xml)
-                Using xmlReader = XmlReader.Create(reader, settings)
+                Using xmlReader As XmlReader = XmlReader.Create(reader, settings)
                     Return XDocument.Load(xmlReader)
                 End Using
             End Using

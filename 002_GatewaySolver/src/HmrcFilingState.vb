@@ -5,4 +5,5 @@ Enum HmrcFilingState
     OutcomeUnknown
     NotSent
     Reply
+    Undelivered = OutcomeUnknown
 End Enum

@@ -197,7 +197,7 @@ Friend NotInheritable Class LaunchOptions
     ''' The notice wording that names each setting for the user; throws for a name Prepare
     ''' never returns.
     ''' </summary>
-    Private Shared Function SettingLabel(ByVal key As String) As String
+    Friend Shared Function SettingLabel(ByVal key As String) As String
         ' Every key Prepare can produce needs a case here; otherwise Names, WasSupplied and
         ' ApplyPrepared throw for it.
         Select Case key

@@ -1,7 +1,7 @@
 #Region "Imports"
 Imports System.IO
 Imports System.IO.Compression
-Imports QuabeLio.GaldeVik
+Imports QuabeLio.ESS_Generic
 Imports QuabeLio
 
 #End Region
@@ -225,6 +225,7 @@ Public Class MainMenu
         Using frmOptions As New Options
             frmOptions.ShowDialog(Me)
         End Using
+        RefreshFilingProfile()
     End Sub
 
     ''' <summary>
@@ -253,13 +254,13 @@ Public Class MainMenu
     End Sub
 
     Private Sub btnViewHMRCMessageQueue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnViewHMRCMessageQueue.Click
-        Using frmListmessages As New HMRC_ListMessages
+        Using frmListmessages As New HMRC_ListMessages(AddressOf HMRC_ListMessages.DeliverRequest, Function() ReleaseConfiguration.VendorId, ReleaseConfiguration.IsPreview, Nothing, Nothing)
             frmListmessages.ShowDialog(Me)
         End Using
     End Sub
 
     Private Sub btnMyAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMyAccount.Click
-        Using frmMyAccount As New MyAccount
+        Using frmMyAccount As New MyAccount(ReleaseConfiguration.IsPreview, AddressOf LocalProfile.LicenceWorkstation, Function(code) Globals.OpenURL(LocalProfile.AccountLookupAddress(code)))
             frmMyAccount.ShowDialog(Me)
         End Using
     End Sub
@@ -290,10 +291,10 @@ Public Class MainMenu
 
     ''' <summary>
     ''' The VAT101 button is hidden in the designer; a click only shows a coming-soon message
-    ''' through GaldeVik.ZenraDex.
+    ''' through ESS_Generic.ESSMessage.
     ''' </summary>
     Private Sub btnVAT101_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVAT101.Click
-        GaldeVik.ZenraDex(GaldeVik.DialogType.MSG, "VAT101 form coming soon", "Coming Soon!", GaldeVik.DialogImage.Information, "", "")
+        ESS_Generic.ESSMessage(ESS_Generic.DialogType.MSG, "VAT101 form coming soon", "Coming Soon!", ESS_Generic.DialogImage.Information, "", "")
     End Sub
 
     Private Sub btnVAT100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVAT100.Click
@@ -419,7 +420,7 @@ Public Class MainMenu
         AddAction(filingActions, "reports", "Prepare a &repayment claim pack", Sub() OpenWindow(New RepaymentPackForm))
         ' "verify" is requested a second time here, so this button reuses the cached bitmap
         ' instead of loading it again.
-        AddAction(filingActions, "verify", "CIS &agent authorisation", Sub() OpenWindow(New CisAgentAuthorisationForm))
+        AddAction(filingActions, "verify", "CIS &agent authorisation", Sub() OpenWindow(New CisAgentAuthorisationForm(AddressOf CisAgentAuthorisationForm.PostToEts, CisAgentCase.RecordFolder())))
 
         Dim reports = AddSection(tabs, "Reports and services")
         AddAction(reports, "intermediaries", "Employment &intermediaries", Sub() OpenWindow(New IntermediariesReportForm))

@@ -659,7 +659,7 @@ Partial Public Class MonthlyReturn
                                              Handles btnImportDataFromMSSQL.Click
         ' The SQL import dialog is modal, owned by this form, and disposed when the Using block
         ' ends.
-        Using imp As SqlImportInformationForm = New SqlImportInformationForm()
+        Using imp As SqlImportInformationForm = New SqlImportInformationForm(Sub(address) DesktopLinks.Open(Me, address))
             imp.ShowDialog(Me)
         End Using
     End Sub

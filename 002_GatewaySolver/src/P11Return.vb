@@ -331,7 +331,7 @@ Public Class P11Return
 
                         ' Rows are dispatched on their category: "1" is passed over, "16" fills
                         ' TravAndSub, and rows of any other category add nothing.
-                        Select Case ExpPaidType.PaystreamBenefitCategory
+                        Select Case ExpPaidType.GalrivioBenefitCategory
                             Case CStr(1) 'only write the total travelling section 
                                 ExpPaid = Nothing
                                 Continue For

@@ -348,7 +348,7 @@ Friend Class ReturnHistoryForm : Inherits Form
     Private Sub FindReceipt()
         Dim item = SelectedRecord()
         If item Is Nothing Then Return
-        Using queueForm As New CisRecoveryQueueForm(item, directory, False, New CisRecoveryQueue())
+        Using queueForm As New CisRecoveryQueueForm(item, directory, False, New CisRecoveryQueue(AddressOf HMRC_ListMessages.DeliverRequest, Function() ReleaseConfiguration.VendorId))
             queueForm.LoadList()
             queueForm.ShowDialog(Me)
         End Using

@@ -16,6 +16,7 @@ Public Class StatusItem
         Pending
         Complete
         Running
+        NotStarted = None
     End Enum
 
     ''' <summary>

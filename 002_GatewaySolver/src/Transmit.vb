@@ -86,6 +86,10 @@ Public Class Transmit
         TestSubmit
         LivePoll
         TestPoll
+        GATEWAYLIVEURL = LiveSubmit : Filing = LiveSubmit : queryconversation = LiveSubmit
+        GATEWAYTESTURL = TestSubmit : FilingTest = TestSubmit : testQueryconversation = TestSubmit
+        Status = LivePoll : HMRCCIS = LivePoll : polldelete = LivePoll
+        StatusTest = TestPoll : HMRCCISTest = TestPoll : testPolldelete = TestPoll
     End Enum
     Public Sub New(ByVal URLType As URLType)
         ActiveURL = URLType

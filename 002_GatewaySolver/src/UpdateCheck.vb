@@ -15,7 +15,7 @@ Module UpdateCheck
 
         Try
             ' compare current version number to that available online
-            Dim current_version_values As String() = Globals.OpenURL("https://download.torlatec.com/update_check/GatewaySolver.cfg").Split(";", 2)
+            Dim current_version_values As String() = Globals.OpenURL("https://download.torlatec.com/update_check/GatewaySolver.cfg").Split({";"c}, 2)
             Dim new_version_number As System.Version = Nothing
 
             ' The split yields at most two pieces: a version, then a description. An unparseable

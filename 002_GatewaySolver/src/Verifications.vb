@@ -533,7 +533,7 @@ Public Class Verifications
         ' exists and before the namespaces are added; it then goes in just before the IRheader's
         ' last child.
         XmlNodeIRmark = xmlDoc.CreateElement("IRmark")
-        XmlNodeIRmark.InnerText = XMLCreation.GenerateIRMark(Globals.MessageType.Verify, xmlDoc.OuterXml)
+        XmlNodeIRmark.InnerText = XMLCreation.GenerateIRMark(Globals.MessageType.CISSubcontractor, xmlDoc.OuterXml)
         XmlNodeIRheader.InsertBefore(XmlNodeIRmark, XmlNodeIRheader.LastChild)
 
         Dim strXML As String = xmlDoc.OuterXml

@@ -151,7 +151,7 @@ Module XMLCreation
                 ' its own warning and returns "".
                 oXMLDoc.LoadXml(BodyString)
             Catch ex As Exception
-                Globals.MessageBox("The XML file is badly formed", "Unable to import XML", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Globals.ShowMessageBox("The XML file is badly formed", "Unable to import XML", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Throw ex
             End Try
 
@@ -164,7 +164,7 @@ Module XMLCreation
                     ' messages.
                     oXMLDoc.SelectSingleNode("//IRheader").RemoveChild(oXMLDoc.SelectSingleNode("//IRmark"))
                 Catch ex As Exception
-                    Globals.MessageBox("Unable to apply IR mark. Please contact support@helpdesk.example with a sample of the data you are using and we will fix it.", "Unable to apply IR mark", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Globals.ShowMessageBox("Unable to apply IR mark. Please contact support@helpdesk.example with a sample of the data you are using and we will fix it.", "Unable to apply IR mark", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Throw ex
                 End Try
             End If
@@ -233,7 +233,7 @@ Module XMLCreation
             ' Every failure above, including the rethrows from the inner Catch blocks, ends here:
             ' the exception is reported, the user is warned, and the empty string signals failure.
             Globals.ReportException(ex)
-            Globals.MessageBox("There was a problem creating the IR Mark for this return. Please could you report this issue (with a screenshot of this message) to: support@helpdesk.example. This will open a support ticket and we'll be right on it.", "Error creating IRMark", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Globals.ShowMessageBox("There was a problem creating the IR Mark for this return. Please could you report this issue (with a screenshot of this message) to: support@helpdesk.example. This will open a support ticket and we'll be right on it.", "Error creating IRMark", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return ""
         End Try
     End Function

@@ -1,8 +1,10 @@
-Public Module GaldeVik
+Public Module ESS_Generic
   Public Enum DialogType
     OKOnly
     OKCancel
     YesNo
+    OK = OKOnly : OK_Only = OKOnly : ws_OK = OKOnly : DisplayOKOnly = OKOnly : Information = OKOnly : MSG = OKOnly : MsgError = OKOnly : CancelOnly = OKOnly
+    Yes_No = YesNo : DisplayYesNo = YesNo : YesConfirm = YesNo : YesNoCancel = YesNo
   End Enum
 
   Public Enum DialogImage
@@ -15,9 +17,15 @@ Public Module GaldeVik
     warning
     unknown
     question_and_answer
+    I = information : Asterisk = information : Default_Notification = information
+    CheckImage = check : Success = check : Tick_Green = check
+    StopImage = [stop] : Stop_Red = [stop] : Stop_Renamed = [stop] : ErrorStop = [stop] : Critical = [stop]
+    E = [error] : ErrorImage = [error] : Default_Error = [error] : ws_Error = [error] : Bug = [error]
+    W = warning : Alert = warning : Exclamation = warning
+    Question = question_and_answer : Default_Question = question_and_answer : Clock = question_and_answer
   End Enum
 
-  Function ZenraDex(ByVal DialogType As DialogType, ByVal DialogTitle As String, ByVal DialogText As String, ByVal DialogImage As DialogImage, Optional ByVal HelpFilePath As String = "", Optional ByVal HelpFileTopicID As String = "") As System.Windows.Forms.DialogResult
+  Function ESSMessage(Optional ByVal DialogType As DialogType = DialogType.OKOnly, Optional ByVal DialogTitle As String = "", Optional ByVal DialogText As String = "", Optional ByVal DialogImage As DialogImage = DialogImage.information, Optional ByVal HelpFilePath As String = "", Optional ByVal HelpFileTopicID As String = "") As System.Windows.Forms.DialogResult
     'Display a modal dialog
     'Link into help file if necessary
     Using NewMsgBox As New ZenreMex
@@ -140,7 +148,7 @@ Public Module GaldeVik
             Loop
             Contents = "Improvements in this version: " & vbCrLf & Contents
 
-            If ZenraDex(DialogType.YesNo, "A new update has been found", _
+            If ESSMessage(DialogType.YesNo, "A new update has been found", _
                           "A new version " & NewVer & " of " & ProductName & " is now available. New versions contain fixes and improvements and you should keep up to date for the best experience. Would you like to download it now?" & vbCrLf & vbCrLf & Contents, DialogImage.question_and_answer, "", "") = Windows.Forms.DialogResult.Yes Then
 
               'OPEN WEB BROWSER WITH URL OF PRODUCT FOR UPGRADE

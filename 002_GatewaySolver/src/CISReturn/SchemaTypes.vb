@@ -70,6 +70,7 @@ End Namespace
 
 
 #Region "VATReturnxx-v2"
+Partial Public Class XSDChoiceSample
 ''' <summary>
 ''' IncludeInSchema False leaves this enum out of schemas exported from these types. None is value 0
 ''' and so the default.
@@ -93,6 +94,7 @@ Public Enum ItemChoiceType
     '''<remarks/>
     DecimalNumber
 End Enum
+End Class
 #End Region
 
 #Region "VATReturnxx-v2"

@@ -66,10 +66,10 @@ Public Class EmployerAligmentSubmission_12_13
                         ' ForeignCountry takes precedence over the postcode; if it is False and
                         ' UKPostcode is blank, neither choice is set.
                         If SourceEmployee.EmployeeDetail.Address.ForeignCountry Then
-                            .EmployeeDetails.Address.ItemElementName = ItemChoiceType.ForeignCountry
+                            .EmployeeDetails.Address.ItemElementName = EAS.ItemChoiceType.ForeignCountry
                             .EmployeeDetails.Address.Item = SourceEmployee.EmployeeDetail.Address.ForeignCountry
                         ElseIf Not SourceEmployee.EmployeeDetail.Address.UKPostcode = "" Then
-                            .EmployeeDetails.Address.ItemElementName = ItemChoiceType.UKPostcode
+                            .EmployeeDetails.Address.ItemElementName = EAS.ItemChoiceType.UKPostcode
                             .EmployeeDetails.Address.Item = SourceEmployee.EmployeeDetail.Address.UKPostcode
                         End If
 

@@ -13,14 +13,14 @@ Namespace RTI.Model.Forms
         ''' The list starts empty rather than Nothing, so the employee loop simply runs zero times
         ''' when nothing was added and produces an FPS without any Employee elements.
         ''' </summary>
-        Public Employees As List(Of RTI.Model.Forms.Employee) = New List(Of Employee)
+        Public Employees As List(Of RTI.Model.Employee) = New List(Of Employee)
         Public CompressedPart As String
 
         ''' <summary>
         ''' When Nothing, no FinalSubmission or QuestionsAndDeclarations block is written into the
         ''' FPS at all.
         ''' </summary>
-        Public FinalSubmission As RTI.Model.Forms.FinalSubmission
+        Public FinalSubmission As RTI.Model.FinalSubmission
         ''' <summary>
         ''' Read only when FinalSubmission is set; each of its six flags then becomes an explicit
         ''' yes or no answer in the output.
@@ -96,10 +96,10 @@ Namespace RTI.Model.Forms
                                 ' is written under; the If/ElseIf writes at most one of foreign
                                 ' country or UK postcode, the first branch taking precedence, and
                                 ' leaves Item unset when neither applies.
-                                .EmployeeDetails.Address.ItemElementName = ItemChoiceType.ForeignCountry
+                                .EmployeeDetails.Address.ItemElementName = HMRC.RTI.v2_1.ItemChoiceType.ForeignCountry
                                 .EmployeeDetails.Address.Item = EmployeeIn.EmployeeDetail.Address.ForeignCountry
                             ElseIf EmployeeIn.EmployeeDetail.Address.UKPostcode <> "" Then
-                                .EmployeeDetails.Address.ItemElementName = ItemChoiceType.UKPostcode
+                                .EmployeeDetails.Address.ItemElementName = HMRC.RTI.v2_1.ItemChoiceType.UKPostcode
                                 .EmployeeDetails.Address.Item =
                                     EmployeeIn.EmployeeDetail.Address.UKPostcode
                             End If

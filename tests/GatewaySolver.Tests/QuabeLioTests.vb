@@ -1,0 +1,12 @@
+Imports QuabeLio
+
+Public Class QuabeLioTests
+    <Fact>
+    Public Sub MessageDialogReturnsTheButtonThatWasPressed()
+        Dim answer = OnStaThread(Function()
+                                     WhenOpen("ZenreMex", Sub(dialog) Press(dialog, "NO_Button"))
+                                     Return ESS_Generic.ESSMessage(ESS_Generic.DialogType.YesNo, "Check", "Send the return now?", ESS_Generic.DialogImage.Question, "", "")
+                                 End Function)
+        Assert.Equal(DialogResult.No, answer)
+    End Sub
+End Class

@@ -1,0 +1,41 @@
+''' <summary>
+''' Runs a modal screen on its own STA thread and answers it as a person would: once the named
+''' form is open, the given action presses its buttons.
+''' </summary>
+Friend Module UiRunner
+    Friend Function OnStaThread(Of T)(work As Func(Of T)) As T
+        Dim result As T
+        Dim failure As Exception = Nothing
+        Dim thread As New Threading.Thread(Sub()
+                                               Try
+                                                   result = work()
+                                               Catch ex As Exception
+                                                   failure = ex
+                                               End Try
+                                           End Sub)
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        If Not thread.Join(60000) Then Throw New TimeoutException("The screen did not close.")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Return result
+    End Function
+
+    ''' <summary>Calls answer with the first open form of the given type name, on the UI thread.</summary>
+    Friend Sub WhenOpen(formTypeName As String, answer As Action(Of Form))
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If open.GetType().Name = formTypeName AndAlso open.Visible Then
+                                           timer.Stop()
+                                           answer(open)
+                                           Return
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Friend Sub Press(form As Form, buttonName As String)
+        CType(form.Controls.Find(buttonName, True)(0), Button).PerformClick()
+    End Sub
+End Module
