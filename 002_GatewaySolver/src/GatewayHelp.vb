@@ -718,7 +718,7 @@ Module GatewayHelp
                 Dim menu = window.Menu.Handle
                 ' The glyph edge scales with DPI and never drops below 16. For example, 144 DPI
                 ' gives 16 × 144 / 96 = 24, and 72 DPI gives 12, which is raised to 16.
-                Dim edge As Integer = Math.Max(16, CInt(16 * window.DeviceDpi / 96.0))
+                Dim edge As Integer = Math.Max(16, CInt(16 * window.CreateGraphics().DpiX / 96.0))
 
                 If active IsNot Nothing AndAlso active.Key = key AndAlso active.Edge = edge Then
                     ' The asset for this window and target size is already

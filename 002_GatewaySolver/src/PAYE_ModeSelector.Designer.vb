@@ -26,7 +26,6 @@ Partial Class PAYE_ModeSelector
         Me.LabelX3 = New DevComponents.DotNetBar.LabelX()
         Me.LabelX1 = New DevComponents.DotNetBar.LabelX()
         Me.btnP35 = New DevComponents.DotNetBar.ButtonX()
-        Me.btnP11D = New DevComponents.DotNetBar.ButtonX()
         Me.btnClose = New DevComponents.DotNetBar.ButtonX()
         Me.PanelEx1.SuspendLayout()
         Me.SuspendLayout()
@@ -38,7 +37,6 @@ Partial Class PAYE_ModeSelector
         Me.PanelEx1.Controls.Add(Me.LabelX3)
         Me.PanelEx1.Controls.Add(Me.LabelX1)
         Me.PanelEx1.Controls.Add(Me.btnP35)
-        Me.PanelEx1.Controls.Add(Me.btnP11D)
         Me.PanelEx1.Controls.Add(Me.btnClose)
         Me.PanelEx1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PanelEx1.Location = New System.Drawing.Point(0, 0)
@@ -85,16 +83,6 @@ Partial Class PAYE_ModeSelector
         Me.btnP35.TabIndex = 2
         Me.btnP35.Text = "&P35 and P14 end-of-year return"
         '
-        'btnP11D
-        '
-        Me.btnP11D.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
-        Me.btnP11D.ColorTable = DevComponents.DotNetBar.eButtonColor.Office2007WithBackground
-        Me.btnP11D.Location = New System.Drawing.Point(100, 108)
-        Me.btnP11D.Name = "btnP11D"
-        Me.btnP11D.Size = New System.Drawing.Size(328, 30)
-        Me.btnP11D.TabIndex = 3
-        Me.btnP11D.Text = "P11&D and P11D(b) expenses and benefits return"
-        '
         'btnClose
         '
         Me.btnClose.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
@@ -127,6 +115,5 @@ Partial Class PAYE_ModeSelector
     Friend WithEvents LabelX3 As DevComponents.DotNetBar.LabelX
     Friend WithEvents LabelX1 As DevComponents.DotNetBar.LabelX
     Friend WithEvents btnP35 As DevComponents.DotNetBar.ButtonX
-    Friend WithEvents btnP11D As DevComponents.DotNetBar.ButtonX
     Friend WithEvents btnClose As DevComponents.DotNetBar.ButtonX
 End Class

@@ -10,10 +10,4 @@ Public Class PAYE_ModeSelector
         End Using
     End Sub
 
-    Private Sub btnP11D_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP11D.Click
-        Using frmP11d As New P11dBulkImportervb
-            frmP11d.ShowDialog(Me)
-        End Using
-    End Sub
-
 End Class

@@ -21,7 +21,7 @@ Public Module ESS_Generic
     CheckImage = check : Success = check : Tick_Green = check
     StopImage = [stop] : Stop_Red = [stop] : Stop_Renamed = [stop] : ErrorStop = [stop] : Critical = [stop]
     E = [error] : ErrorImage = [error] : Default_Error = [error] : ws_Error = [error] : Bug = [error]
-    W = warning : Alert = warning : Exclamation = warning
+    W = warning : WarningImage = warning : Alert = warning : Exclamation = warning
     Question = question_and_answer : Default_Question = question_and_answer : Clock = question_and_answer
   End Enum
 
