@@ -4,6 +4,7 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+export PATH="$PWD/stubs/Shell:$PATH" # stubs/Shell/xdg-open records the addresses and mail links opened
 dotnet build GatewaySolver.sln -c Release -nologo -v q || exit 1
 out=tests/GatewaySolver.Tests/bin/Release/net48
 log=$(mktemp)

@@ -540,7 +540,8 @@ Public MustInherit Class CisRecordEditor
         Dim csv = CisClaimPack.LedgerCsv(ReadRecord())
         Using save As New SaveFileDialog() With {.Title = "Export the reviewed CIS132 worksheet", .Filter = "CSV files (*.csv)|*.csv", .FileName = "CIS132-" & book.Utr.Substring(6) & "-" & book.StartYear & ".csv"}
             If save.ShowDialog(Me) <> DialogResult.OK Then Return
-            Dim bytes = New System.Text.UTF8Encoding(True).GetBytes(csv)
+            ' GetBytes never adds the byte-order mark the encoding names, so its preamble leads the file.
+            Dim utf8 = New System.Text.UTF8Encoding(True), bytes = utf8.GetPreamble().Concat(utf8.GetBytes(csv)).ToArray()
             ' The bytes are prepared before the write, and the store's WriteAtomic only passes the
             ' output stream to this callback.
             CisYearStore.WriteAtomic(save.FileName, Sub(output) output.Write(bytes, 0, bytes.Length))

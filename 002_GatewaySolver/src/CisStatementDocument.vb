@@ -99,6 +99,13 @@ Friend Class CisStatementDocument
 		' Rejects a margin area below 320 by 220 before any drawing is done.
 		If bounds.Width < 320 OrElse bounds.Height < 220 Then Throw New InvalidDataException("The printable area is too small. Select a larger paper size or smaller margins.")
 		Dim graphics0 As Graphics = e.Graphics
+		' A printer page comes in hundredths of an inch, but Mono's printer output places text in points;
+		' drawing the page in points keeps text, rules and layout boxes together. The preview draws in
+		' pixels, and Mono hands every printed page the same Graphics, already set to points.
+		If graphics0.PageUnit <> GraphicsUnit.Pixel Then
+			graphics0.PageUnit = GraphicsUnit.Point
+			bounds = Rectangle.Round(New RectangleF(bounds.X * 0.72F, bounds.Y * 0.72F, bounds.Width * 0.72F, bounds.Height * 0.72F))
+		End If
 		Dim statement = batch.Statements(statementIndex)
 		Using title As New Font("Segoe UI", 19, FontStyle.Bold), heading As New Font("Segoe UI", 11, FontStyle.Bold),
 		 body As New Font("Segoe UI", 10), footer As New Font("Segoe UI", 9),

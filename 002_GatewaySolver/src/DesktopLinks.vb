@@ -11,6 +11,8 @@ Friend NotInheritable Class DesktopLinks
     Friend Shared Sub Open(owner As IWin32Window, target As String, Optional installedProgram As Boolean = False)
         Try
             Dim start As New ProcessStartInfo(target) With {.UseShellExecute = Not installedProgram}
+            ' Mono cannot shell-open an address itself; the desktop's opener (xdg-open) takes it.
+            If Not installedProgram AndAlso Environment.OSVersion.Platform = PlatformID.Unix Then start = New ProcessStartInfo("xdg-open", """" & target & """") With {.UseShellExecute = False}
             If installedProgram Then
                 start.WorkingDirectory = IO.Path.GetDirectoryName(target)
             End If

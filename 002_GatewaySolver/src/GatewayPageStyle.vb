@@ -98,7 +98,8 @@ Friend Module GatewayPageStyle
 					End Using
 					' The picture box owns the copied bitmap and releases it when the box is
 					' disposed.
-					AddHandler icon.Disposed, Sub() icon.Image.Dispose()
+					Dim artworkImage = icon.Image
+					AddHandler icon.Disposed, Sub() artworkImage.Dispose()
 					header.ColumnCount = 3
 					header.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))
 					header.Controls.Add(icon, 1, 0)

@@ -126,12 +126,11 @@ Friend Class HelpArticleWindow
                             If line.StartsWith("- ", StringComparison.Ordinal) Then line = "• " & line.Substring(2)
                         End If
                         ' Headings are bold in the header colour; lines
-                        ' inside a fence are set in monospace.
-                        Using style As New Font(If(inFence, FontFamily.GenericMonospace, pageFont.FontFamily), If(heading, 15.0F, If(subHeading, 12.0F, 10.0F)), If(subHeading, FontStyle.Bold, FontStyle.Regular))
+                        ' inside a fence are set in monospace. The box keeps the font (Mono measures with it later), so it is not disposed here.
+                        Dim style As New Font(If(inFence, FontFamily.GenericMonospace, pageFont.FontFamily), If(heading, 15.0F, If(subHeading, 12.0F, 10.0F)), If(subHeading, FontStyle.Bold, FontStyle.Regular))
                             body.SelectionFont = style
                             body.SelectionColor = If(subHeading, GatewayPageStyle.HeaderText, GatewayPageStyle.Ink)
                             body.AppendText(line & Environment.NewLine)
-                        End Using
                     End If
                 End If
                 line = article.ReadLine()

@@ -414,7 +414,14 @@ Public Class MainMenu
         Dim filingActions = AddSection(tabs, "Construction Industry Scheme")
         AddAction(filingActions, "verify", "&Verify subcontractors", AddressOf btnVerifySubcontractors_Click)
         AddAction(filingActions, "return", "&Monthly return (CIS300)", AddressOf btnSendMonthlyReturn_Click)
-        AddAction(filingActions, "history", "Return &history and amendments", Sub() OpenWindow(New ReturnHistoryForm))
+        AddAction(filingActions, "history", "Return &history and amendments", Sub()
+                                                                                   ' ReturnHistory.Folder refuses a profile without a ten-digit UTR; its message says what to enter.
+                                                                                   Try
+                                                                                       OpenWindow(New ReturnHistoryForm)
+                                                                                   Catch ex As IO.InvalidDataException
+                                                                                       MessageBox.Show(Me, ex.Message, "CIS return history", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                                                                   End Try
+                                                                               End Sub)
         AddAction(filingActions, "statements", "Payment and &deduction statements", Sub() OpenWindow(New PaymentStatementsForm))
         AddAction(filingActions, "workpapers", "Deductions &suffered (CIS132)", Sub() OpenWindow(New ReconciliationForm))
         AddAction(filingActions, "reports", "Prepare a &repayment claim pack", Sub() OpenWindow(New RepaymentPackForm))

@@ -14,7 +14,7 @@ Partial Public Class MonthlyReturn
     ''' polling. FormLoaded is set only after the period list is filled.
     ''' </summary>
     Private Sub MonthlyReturn_Load(ByVal sender As System.Object,
-                                   ByVal e As System.EventArgs)
+                                   ByVal e As System.EventArgs) Handles Me.Load
         ' The form is scaled by the ratio of screen DPI to the 96 DPI baseline, so at 144 DPI
         ' everything grows by 1.5.
         Using screenGraphics = CreateGraphics()

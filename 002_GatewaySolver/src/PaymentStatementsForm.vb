@@ -110,6 +110,9 @@ Friend Class PaymentStatementsForm
                                               End Sub
         AddHandler history.CurrentCellChanged, Sub() RefreshActions()
         AddHandler month.ValueChanged, Sub() RefreshActions()
+        ' Mono raises no ValueChanged when the month box is ticked, so the tick is also read after a click or key.
+        AddHandler month.MouseUp, Sub() RefreshActions()
+        AddHandler month.KeyUp, Sub() RefreshActions()
         ' BuildReview throws InvalidDataException for incomplete choices, and rereading the CSV
         ' can also fail; any exception is shown as a message instead of ending the app. Using
         ' disposes the review dialog once its modal session closes.

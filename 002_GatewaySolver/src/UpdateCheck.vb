@@ -38,7 +38,7 @@ Module UpdateCheck
             If QuabeLio.ESS_Generic.ESSMessage(QuabeLio.ESS_Generic.DialogType.YesNo, "Gateway Solver update", new_version_info, QuabeLio.ESS_Generic.DialogImage.Question, "", "") = DialogResult.Yes Then
                 ' Starting a process with an address opens it in the default handler, normally the
                 ' browser.
-                Process.Start("https://download.torlatec.com/SetupGatewaySolver.exe")
+                DesktopLinks.Open(Nothing, "https://download.torlatec.com/SetupGatewaySolver.exe")
             End If
             ' True means a newer version was offered, whatever the user answered.
             Return True
