@@ -101,7 +101,11 @@ Module Program
                     Return Record("rti-returns", body, {"CompanyName", "LicensedCompanyPasscode", "HMRCMessageType", "PayloadFileType", "PayloadContent"}, "SUCCESS: RTI return {0} recorded")
                 End If
             Case "download.torlatec.com"
-                If path = "/update_check/GatewaySolver.cfg" Then Return (200, "text/plain", Setting("STANDIN_UPDATE_VERSION", "2.96.0.0") & ";" & Setting("STANDIN_UPDATE_NOTES", ""))
+                If path = "/update_check/GatewaySolver.cfg" Then
+                    ' A GatewaySolver.cfg in the data folder, if present, is served as it stands; otherwise the settings.
+                    Dim file = IO.Path.Combine(DataFolder, "GatewaySolver.cfg")
+                    Return (200, "text/plain", If(IO.File.Exists(file), IO.File.ReadAllText(file), Setting("STANDIN_UPDATE_VERSION", "2.96.0.0") & ";" & Setting("STANDIN_UPDATE_NOTES", "")))
+                End If
             Case "www.vendor.example"
                 If path = "/" Then Return (200, "text/html", "<!DOCTYPE html><html><head><title>Gateway Solver</title></head><body><h1>Gateway Solver</h1><p>Local stand-in of the vendor's home page.</p></body></html>")
         End Select

@@ -91,8 +91,8 @@ Public Class CisFilingTests
     Private Shared Function BuiltReturn() As XDocument
         Dim built As New CIS300(3) With {.GatewayTest = True, .PeriodEnd = "2026-12-05"}
         built.AddContractor("2234567890", "123PA00045678")
-        built.AddSubcontractor("", "", "", "Oakfield Roofing Ltd", 300D, "12345678", "", 240D, 1500D, False, "1111111111", "V1000000001", "SUB001")
-        built.AddSubcontractor("Ann", "", "Lee", "", 0D, "", "AB123456C", 160.1D, 800D, False, "4222333444", "V1000000001", "SUB002")
+        built.AddSubcontractor("", "", "", "Oakfield Roofing Ltd", 300.00D, "12345678", "", 240.00D, 1500.00D, False, "1111111111", "V1000000001", "SUB001")
+        built.AddSubcontractor("Ann", "", "Lee", "", 0.00D, "", "AB123456C", 160.10D, 800.00D, False, "4222333444", "V1000000001", "SUB002")
         built.SetReviewedDeclarations(True, False, True, Nothing, False)
         Return ReturnHistory.Parse(built.ToXml())
     End Function
@@ -244,6 +244,20 @@ Public Class CisFilingTests
                             Case "twice" : Cis(envelope, "IRenvelope").Single().AddAfterSelf(New XElement(Cis(envelope, "IRenvelope").Single()))
                         End Select
                         Assert.Contains(message, Assert.Throws(Of InvalidDataException)(Function() Reviewed(envelope, test, period)).Message)
+                        Return True
+                    End Function)
+    End Sub
+
+    <Fact>
+    Public Sub AmendmentListsTheChangedFigureAndKeepsPaymentsInWholePounds()
+        WithProfile(Function(home)
+                        Dim record = Reviewed(BuiltReturn())
+                        Dim grid = ReturnHistoryForm.CreateEditGrid(record)
+                        Dim proposal = Function() ReturnHistoryForm.Proposal(record, grid, False, "", "yes", "yes", "")
+                        grid.Rows(0).Cells("TotalDeducted").Value = "250"
+                        Assert.Equal("Row 1 · Oakfield Roofing Ltd · Deducted (£)  240.00 → 250.00", ReturnHistoryForm.Compare(record, proposal()).Single())
+                        grid.Rows(1).Cells("TotalPayments").Value = "800.50"
+                        Assert.Contains("whole pounds on row 2", Assert.Throws(Of InvalidDataException)(Function() proposal()).Message)
                         Return True
                     End Function)
     End Sub

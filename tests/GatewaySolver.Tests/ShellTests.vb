@@ -261,53 +261,12 @@ Public Class ShellTests
                       "Environment=Test"}, found)
     End Sub
 
-    ''' <summary>
-    ''' An HTTP proxy on a free local port (set as the ProxyString setting) that answers each HTTPS request itself,
-    ''' with the service stand-in's certificate: the update file with the given text, "none" for anything else.
-    ''' </summary>
-    Private Shared Function UpdateProxy(updateFile As String) As TcpListener
-        Dim certificate As New System.Security.Cryptography.X509Certificates.X509Certificate2(
-            Path.Combine(If(Environment.GetEnvironmentVariable("STANDIN_DATA"), "/tmp/service-standin"), "server.pfx"), "standin")
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim head = Function(stream As Stream)
-                       Dim text As New System.Text.StringBuilder()
-                       Do Until text.ToString().EndsWith(vbCrLf & vbCrLf) OrElse text.Length > 8192
-                           Dim value = stream.ReadByte()
-                           If value < 0 Then Exit Do
-                           text.Append(ChrW(value))
-                       Loop
-                       Return text.ToString()
-                   End Function
-        Task.Run(Sub()
-                     Do
-                         Try
-                             Using client = listener.AcceptTcpClient(), stream = client.GetStream()
-                                 head(stream)
-                                 Dim tunnel = System.Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 Connection established" & vbCrLf & vbCrLf)
-                                 stream.Write(tunnel, 0, tunnel.Length)
-                                 Using tls As New System.Net.Security.SslStream(stream)
-                                     tls.AuthenticateAsServer(certificate, False, System.Security.Authentication.SslProtocols.Tls12, False)
-                                     Dim body = If(head(tls).Contains(" /update_check/GatewaySolver.cfg "), updateFile, "none")
-                                     Dim reply = System.Text.Encoding.UTF8.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: " & System.Text.Encoding.UTF8.GetByteCount(body) & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & body)
-                                     tls.Write(reply, 0, reply.Length)
-                                 End Using
-                             End Using
-                         Catch ex As ObjectDisposedException
-                             Return
-                         Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is SocketException OrElse TypeOf ex Is System.Security.Authentication.AuthenticationException
-                             If Not listener.Server.IsBound Then Return
-                         End Try
-                     Loop
-                 End Sub)
-        Settings.ProxyString = "127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port
-        Return listener
-    End Function
-
     <Fact>
     Public Sub StartOffersTheNewerVersionAndASecondLaunchAsksToSwitch()
         Dim offer As String = Nothing, question As String = Nothing
-        Dim proxy = UpdateProxy("2.97.0.0;Faster CIS300 checks,New EC sales screen")
+        ' The service stand-in serves this file as its GatewaySolver.cfg while it exists.
+        Dim updateFile = Path.Combine(If(Environment.GetEnvironmentVariable("STANDIN_DATA"), "/tmp/service-standin"), "GatewaySolver.cfg")
+        File.WriteAllText(updateFile, "2.97.0.0;Faster CIS300 checks,New EC sales screen")
         Try
             RunProgram({}, ("ZenreMex", Sub(dialog)
                                             offer = All(dialog).OfType(Of TextBox)().First(Function(box) box.Text.Contains("2.97")).Text
@@ -322,7 +281,7 @@ Public Class ShellTests
                                               WhenOpen("MainMenu", Sub(menu) menu.Close())
                                           End Sub))
         Finally
-            proxy.Stop()
+            File.Delete(updateFile)
         End Try
         Assert.StartsWith("Gateway Solver 2.97.0.0 is available." & Environment.NewLine & "Faster CIS300 checks" & Environment.NewLine & "New EC sales screen", offer)
         Assert.Equal({"https://download.torlatec.com/SetupGatewaySolver.exe"}, Lines(openLog, 1))

@@ -13,6 +13,7 @@ Friend Module UiRunner
                                                    failure = ex
                                                End Try
                                            End Sub)
+        thread.IsBackground = True
         thread.SetApartmentState(Threading.ApartmentState.STA)
         thread.Start()
         If Not thread.Join(60000) Then Throw New TimeoutException("The screen did not close.")
