@@ -239,6 +239,10 @@ Friend Module GatewayPageStyle
 		table.ColumnHeadersDefaultCellStyle.Font = TableHeadingFont
 		table.ColumnHeadersDefaultCellStyle.Padding = New Padding(8, 4, 8, 4)
 		table.DefaultCellStyle.Padding = New Padding(8, 3, 8, 3)
+		' Rows are made tall enough for the font and the cell padding; Mono does not size them itself.
+		Dim fit = Sub() table.RowTemplate.Height = table.Font.Height + table.DefaultCellStyle.Padding.Vertical + 6
+		AddHandler table.FontChanged, Sub() fit()
+		fit()
 
 		Dim apply = Sub() PaintTable(table, SystemInformation.HighContrast)
 		AddHandler table.SystemColorsChanged, Sub() apply()

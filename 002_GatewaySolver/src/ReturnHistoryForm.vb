@@ -37,8 +37,6 @@ Friend Class ReturnHistoryForm : Inherits Form
         ' take their top and bottom edges during docking and the grid fills only the space left
         ' between them.
         Controls.Add(records) : Controls.Add(pageHeader) : Controls.Add(actions)
-        ' Rows are made tall enough for the font and the styled cell padding; Mono does not size them itself.
-        records.RowTemplate.Height = records.Font.Height + records.DefaultCellStyle.Padding.Vertical + 6
         Padding = New Padding(14)
 
         For Each caption In {"Tax month ending", "Status", "HMRC reference", "Recorded"}
