@@ -10,27 +10,6 @@ Public Class CisFilingTests
         {"HMRCTaxOfficeNumber", "123"}, {"HMRCTaxOfficeReference", "AB45678"}, {"GATEWAYSenderID", "STANDIN-SENDER"},
         {"GATEWAYAuthenticationValue", "standin-password"}, {"TestMode", True}, {"PollIntervalSeconds", 1}, {"MaxPollTimes", 20}, {"ProxyString", ""}}
 
-    ''' <summary>Runs work with the test contractor's settings and a new folder for user data; both are put back after.</summary>
-    Private Shared Function WithProfile(Of T)(work As Func(Of String, T)) As T
-        Dim saved = Profile.Keys.ToDictionary(Function(key) key, Function(key) Settings(key))
-        Dim dataHome = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
-        Dim home = Path.Combine(Path.GetTempPath(), "cisfiling-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(home)
-        Try
-            For Each item In Profile : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", home)
-            Return work(home)
-        Finally
-            For Each item In saved : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
-            Directory.Delete(home, True)
-        End Try
-    End Function
-
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
-    End Function
-
     ''' <summary>Answers each window of a listed type once as it opens; notes gets each caption, for failure messages. Each
     ''' type has its own timer, as Mono does not tick a timer again while its handler waits in a nested dialog.</summary>
     Private Shared Sub Answering(notes As List(Of String), answers As Dictionary(Of String, Action(Of Form)))
@@ -113,7 +92,7 @@ Public Class CisFilingTests
 
     <Fact>
     Public Sub VerifiedSubcontractorsGetTheirResultsSavedBeforeHmrcsCopyIsCleared()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim csv = Path.Combine(home, "verify.csv"), notes As New List(Of String), status = "", results As String() = Nothing
                         File.WriteAllText(csv, "SUB001,Oakfield Roofing Ltd,company,,,,1111111111,12345678,,,,," & vbCrLf & "SUB003,,soletrader,Pat,,Mason,,,,CD654321A,,," & vbCrLf)
                         OnStaThread(Function()
@@ -148,7 +127,7 @@ Public Class CisFilingTests
 
     <Fact>
     Public Sub MonthlyReturnFromCsvIsFiledAndItsReceiptRecorded()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim notes As New List(Of String)
                         Dim receipt = SendFromGrid(home, True, notes)
                         Dim record = ReturnHistory.ReadAll(ReturnHistory.Folder("2234567890", True)).Single()
@@ -162,7 +141,7 @@ Public Class CisFilingTests
 
     <Fact>
     Public Sub ReturnHistoryRechecksAnAcknowledgedReturnAndExportsItsReceipt()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim notes As New List(Of String)
                         SendFromGrid(home, False, notes)
                         OnStaThread(Function()
@@ -211,7 +190,7 @@ Public Class CisFilingTests
 
     <Fact>
     Public Sub Cis300ForTwoSubcontractorsPassesTheSchemaAndItsIRmarkFollowsTheFigures()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim envelope = BuiltReturn()
                         Assert.Equal(2, ReturnHistory.Rows(Reviewed(envelope)).Count)
                         Dim mark = MarkOf(envelope)
@@ -232,7 +211,7 @@ Public Class CisFilingTests
     <InlineData("nil", "nil return with no subcontractors")>
     <InlineData("twice", "exactly one CIS300 return")>
     Public Sub ReviewRefusesAReturnThatDoesNotMatch(fault As String, message As String)
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim envelope = BuiltReturn(), test = True, period = "2026-12-05"
                         Select Case fault
                             Case "required" : Cis(envelope, "InformationCorrect").Single().Remove()
@@ -250,7 +229,7 @@ Public Class CisFilingTests
 
     <Fact>
     Public Sub AmendmentListsTheChangedFigureAndKeepsPaymentsInWholePounds()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim record = Reviewed(BuiltReturn())
                         Dim grid = ReturnHistoryForm.CreateEditGrid(record)
                         Dim proposal = Function() ReturnHistoryForm.Proposal(record, grid, False, "", "yes", "yes", "")

@@ -12,27 +12,6 @@ Public Class CisRecordsTests
         {"HMRCTaxOfficeNumber", "123"}, {"HMRCTaxOfficeReference", "AB456"}, {"GATEWAYSenderID", "STANDIN-SENDER"}, {"TestMode", True}}
     Private Shared ReadOnly LastYear As Integer = CisYearBook.TaxYear(Date.Today) - 1
 
-    ''' <summary>Runs work with the test contractor's settings and a new folder for user data; both are put back after.</summary>
-    Private Shared Function WithProfile(Of T)(work As Func(Of String, T)) As T
-        Dim saved = Profile.Keys.ToDictionary(Function(key) key, Function(key) Settings(key))
-        Dim dataHome = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
-        Dim home = Path.Combine(Path.GetTempPath(), "cisrecords-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(home)
-        Try
-            For Each item In Profile : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", home)
-            Return work(home)
-        Finally
-            For Each item In saved : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
-            Directory.Delete(home, True)
-        End Try
-    End Function
-
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
-    End Function
-
     Private Shared Function Find(Of T As Control)(form As Control, test As Func(Of T, Boolean)) As T
         Return AllControls(form).OfType(Of T)().First(test)
     End Function
@@ -104,7 +83,7 @@ Public Class CisRecordsTests
         Dim pdfFolder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"), started = Date.Now.AddSeconds(-1)
         Dim printers = Drawing.Printing.PrinterSettings.InstalledPrinters.Cast(Of String)().ToList()
         Assert.True(printers.Contains("PDF"), "Start cupsd and add the cups-pdf printer PDF (see the report of .ci/run).")
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         SaveAcceptedReturn()
                         OnStaThread(Function()
                                         Using form As New PaymentStatementsForm
@@ -143,7 +122,7 @@ Public Class CisRecordsTests
 
     <Fact>
     Public Sub Cis132YearIsSavedReopenedAndExported()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim reopened As String = Nothing, status As String = Nothing
                         OnStaThread(Function()
                                         Using form As New ReconciliationForm
@@ -190,7 +169,7 @@ Public Class CisRecordsTests
 
     <Fact>
     Public Sub RepaymentPackZipHoldsReviewCsvsAndEvidenceCopies()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim statement = Path.Combine(home, "statement.pdf"), entries As String() = Nothing
                         File.WriteAllText(statement, "statement PDS-0525")
                         Dim book = CisYearBook.NewBook(CisYearBook.Company, "6123123123", "", LastYear)
@@ -247,7 +226,7 @@ Public Class CisRecordsTests
 
     <Fact>
     Public Sub AgentAuthorisationPractisesOfflineThenReachesCodeAcceptedOnTheStandIn()
-        WithProfile(Function(home)
+        WithProfile(Profile, Function(home)
                         Dim seen As New List(Of String)
                         OnStaThread(Function()
                                         Using form As New CisAgentAuthorisationForm(AddressOf CisAgentAuthorisationForm.PostToEts, CisAgentCase.RecordFolder())

@@ -157,15 +157,15 @@ Public Class PackageTests
                                                    Case "Setup"
                                                        If Not browsed Then
                                                            browsed = True
-                                                           Within(Of ComboBox)(form).First().SelectedIndex = mode
+                                                           AllControls(form).OfType(Of ComboBox)().First().SelectedIndex = mode
                                                            Click(form, "Browse…")
-                                                       ElseIf Within(Of TextBox)(form).First().Text = folder Then
+                                                       ElseIf AllControls(form).OfType(Of TextBox)().First().Text = folder Then
                                                            form.Tag = action
                                                            Click(form, action)
                                                        End If
                                                    Case "DialogForm"
                                                        form.Tag = folder
-                                                       Choose(Within(Of TreeView)(form).First(), folder)
+                                                       Choose(AllControls(form).OfType(Of TreeView)().First(), folder)
                                                        Click(form, "OK")
                                                    Case "MessageBoxForm"
                                                        Dim message = CStr(form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form))
@@ -187,13 +187,9 @@ Public Class PackageTests
         Return (code, messages)
     End Function
 
-    Private Shared Function Within(Of T As Control)(parent As Control) As IEnumerable(Of T)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Within(Of Control)(c))).OfType(Of T)()
-    End Function
-
     ''' <summary>Presses the button after the timer tick returns, so a dialog it opens does not nest in the tick.</summary>
     Private Shared Sub Click(form As Form, text As String)
-        Dim button = Within(Of Button)(form).First(Function(b) b.Text.Replace("&", "") = text)
+        Dim button = AllControls(form).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text)
         form.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 

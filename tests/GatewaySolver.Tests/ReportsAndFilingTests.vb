@@ -12,27 +12,6 @@ Public Class ReportsAndFilingTests
         {"HMRCTaxOfficeNumber", "123"}, {"HMRCTaxOfficeReference", "AB456"}, {"GATEWAYSenderID", "STANDIN-SENDER"},
         {"GATEWAYAuthenticationValue", "standin-password"}, {"TestMode", True}, {"ProxyString", ""}}
 
-    ''' <summary>Runs work with a new folder for user data (and the test contractor's settings); both are put back after.</summary>
-    Private Shared Function InTempData(Of T)(work As Func(Of String, T)) As T
-        Dim saved = Contractor.Keys.ToDictionary(Function(key) key, Function(key) Settings(key))
-        Dim dataHome = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
-        Dim folder = Path.Combine(Path.GetTempPath(), "reports-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Try
-            For Each item In Contractor : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", folder)
-            Return work(folder)
-        Finally
-            For Each item In saved : Settings(item.Key) = item.Value : Next
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
-            Directory.Delete(folder, True)
-        End Try
-    End Function
-
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
-    End Function
-
     Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
@@ -156,7 +135,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub IntermediaryCsvAndErsWorkbookAreCheckedAndTheirCheckedCopiesExported()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim taxYear = If(Date.Today < New Date(Date.Today.Year, 4, 6), Date.Today.Year - 1, Date.Today.Year)
                        Dim csv = Path.Combine(folder, "workers.csv"), start = New Date(taxYear, 4, 6).ToString("dd/MM/yyyy")
                        File.WriteAllText(csv, IntermediaryCsv("Ada,,Crane,,,AB123456C,3 Mill Road,Canterbury,,,CT1 2AA,A,1234567890," & start & ",,4200.50,GBP,Y,Crane Consulting Ltd,3 Mill Road,Canterbury,,,CT1 2AA,01234567",
@@ -198,7 +177,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub FictionalAccountsArePractisedAndAPreparedCopyIsFiledToTheTestGatewayAndFoundInHistory()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim prepared = Path.Combine(folder, "harrier.xhtml"), receipts As New List(Of String)
                        File.WriteAllBytes(prepared, HarrierAccounts())
                        Dim filing As Action(Of Form) =
@@ -259,7 +238,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub SalesListIsImportedSubmittedPolledCollectedExportedAndItsSavedRecordReopened()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim csv = Path.Combine(folder, "import.csv"), copy = Path.Combine(folder, "export.csv"), files As New Queue(Of String)({csv, copy})
                        File.WriteAllText(csv, SalesCsv("DE,123456789,15000,0", "FR,AB123456789,2300,2", "IE,1234567T,,4", "NL,123456789B01,,6,987654321B02"))
                        Dim outcomes As New List(Of String)
@@ -342,7 +321,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub CollectedCis300ReceiptIsSavedBeforeItsConversationIsCleared()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim history = ReturnHistory.Folder("2234567890", True), reference = AcknowledgedReturn(history), outcomes As New List(Of String)
                        OnStaThread(Function()
                                        Using queue As New HMRC_ListMessages(AddressOf HMRC_ListMessages.DeliverRequest, Function() ReleaseConfiguration.VendorId, ReleaseConfiguration.IsPreview, Nothing, Nothing)
@@ -457,7 +436,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub GatewayRepliesAreMatchedToTheFilingBeforeTheHistoryRecordsThem()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim history As New CompaniesHouseFilingHistory(folder), accounts = HarrierAccounts()
                        Dim reserve = Function() history.Reserve("Test", "STANDIN0001", "09876543", "Harrier Joinery Ltd", #2025-04-01#, #2026-03-31#, AccountsReviewer.Micro, CompaniesHouseFilingHistory.Digest(accounts))
                        Dim submit = Function(gateway As CompaniesHouseGateway, row As XElement) history.SaveOutcome(row, "STANDIN0001",
@@ -498,7 +477,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub AReceiptThatDoesNotReconcileLeavesTheListPendingAndASecondSubmissionIsRefused()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim declaration = EcSalesDeclaration.ReadText(SalesCsv("DE,123456789,15000,0", "IE,1234567T,,4"), False, True, Date.Today)
                        Dim profile As New EcSalesProfile With {.SenderId = "STANDIN-SENDER", .Secret = "standin-password", .Postcode = "BT1 1AA", .VatNumber = "123456789"}
                        Dim live As EcSalesFiling.ExchangeRequest = Function(xml, polling) New Transmit(If(polling, Transmit.URLType.TestPoll, Transmit.URLType.TestSubmit)).SendQueueMessage(xml)
@@ -522,7 +501,7 @@ Public Class ReportsAndFilingTests
 
     <Fact>
     Public Sub QueueRequestsAndRepliesAreCheckedBeforeAnyConversationIsShown()
-        InTempData(Function(folder)
+        WithProfile(Contractor, Function(folder)
                        Dim problem = Function(work As Action) Assert.Throws(Of QueueProblem)(work).Message
                        Dim list = Function(password As String) HMRC_ListMessages.DeliverRequest(HmrcQueue.Request(HmrcQueue.Monthly, "list", "", "STANDIN-SENDER", password, True, "9999"), "list", True)
                        Assert.Equal("Enter the Gateway user ID and password for the selected service in Options and settings.", problem(Sub() list("")))

@@ -79,13 +79,9 @@ Public Class ShellTests
                     End Function)
     End Sub
 
-    Private Shared Function All(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(All(child)))
-    End Function
-
     ''' <summary>Clicks the button with this caption, first bringing forward the tab it sits on (hidden buttons ignore clicks).</summary>
     Private Shared Sub Click(window As Control, caption As String)
-        Dim button = All(window).OfType(Of Button)().First(Function(item) item.Text = caption)
+        Dim button = AllControls(window).OfType(Of Button)().First(Function(item) item.Text = caption)
         Dim page = button.Parent
         Do Until page Is Nothing OrElse TypeOf page Is TabPage
             page = page.Parent
@@ -113,7 +109,7 @@ Public Class ShellTests
     Public Sub StartOpensTheHomeWindowWithTheProfileHeader()
         Dim tabs As String() = Nothing, header As String = Nothing
         RunProgram({}, ("MainMenu", Sub(menu)
-                                        tabs = All(menu).OfType(Of TabPage)().Select(Function(tab) tab.Text & " " & All(tab).OfType(Of Button)().Count()).ToArray()
+                                        tabs = AllControls(menu).OfType(Of TabPage)().Select(Function(tab) tab.Text & " " & AllControls(tab).OfType(Of Button)().Count()).ToArray()
                                         header = menu.Controls.Find("PageInstructions", True)(0).Text & " | " & menu.Controls.Find("HomeEnvironment", True)(0).Text
                                         menu.Close()
                                     End Sub))
@@ -269,7 +265,7 @@ Public Class ShellTests
         File.WriteAllText(updateFile, "2.97.0.0;Faster CIS300 checks,New EC sales screen")
         Try
             RunProgram({}, ("ZenreMex", Sub(dialog)
-                                            offer = All(dialog).OfType(Of TextBox)().First(Function(box) box.Text.Contains("2.97")).Text
+                                            offer = AllControls(dialog).OfType(Of TextBox)().First(Function(box) box.Text.Contains("2.97")).Text
                                             Press(dialog, "YES_Button")
                                         End Sub),
                        ("MainMenu", Sub(menu)

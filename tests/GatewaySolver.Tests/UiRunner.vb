@@ -36,6 +36,28 @@ Friend Module UiRunner
         timer.Start()
     End Sub
 
+    Friend Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
+    End Function
+
+    ''' <summary>Runs work with these settings and a new folder for user data (XDG_DATA_HOME); both are put back after.</summary>
+    Friend Function WithProfile(Of T)(profile As Dictionary(Of String, Object), work As Func(Of String, T)) As T
+        Dim settings = Gateway_Solver.My.MySettings.Default
+        Dim saved = profile.Keys.ToDictionary(Function(key) key, Function(key) settings(key))
+        Dim dataHome = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+        Dim home = IO.Path.Combine(IO.Path.GetTempPath(), "gatewaysolver-tests-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(home)
+        Try
+            For Each item In profile : settings(item.Key) = item.Value : Next
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", home)
+            Return work(home)
+        Finally
+            For Each item In saved : settings(item.Key) = item.Value : Next
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
+            IO.Directory.Delete(home, True)
+        End Try
+    End Function
+
     Friend Sub Press(form As Form, buttonName As String)
         CType(form.Controls.Find(buttonName, True)(0), Button).PerformClick()
     End Sub
