@@ -3,8 +3,18 @@ Public Module ESS_Generic
     OKOnly
     OKCancel
     YesNo
-    OK = OKOnly : OK_Only = OKOnly : ws_OK = OKOnly : DisplayOKOnly = OKOnly : Information = OKOnly : MSG = OKOnly : MsgError = OKOnly : CancelOnly = OKOnly
-    Yes_No = YesNo : DisplayYesNo = YesNo : YesConfirm = YesNo : YesNoCancel = YesNo
+    OK = OKOnly
+    OK_Only = OKOnly
+    ws_OK = OKOnly
+    DisplayOKOnly = OKOnly
+    Information = OKOnly
+    MSG = OKOnly
+    MsgError = OKOnly
+    CancelOnly = OKOnly
+    Yes_No = YesNo
+    DisplayYesNo = YesNo
+    YesConfirm = YesNo
+    YesNoCancel = YesNo
   End Enum
 
   Public Enum DialogImage
@@ -17,12 +27,29 @@ Public Module ESS_Generic
     warning
     unknown
     question_and_answer
-    I = information : Asterisk = information : Default_Notification = information
-    CheckImage = check : Success = check : Tick_Green = check
-    StopImage = [stop] : Stop_Red = [stop] : Stop_Renamed = [stop] : ErrorStop = [stop] : Critical = [stop]
-    E = [error] : ErrorImage = [error] : Default_Error = [error] : ws_Error = [error] : Bug = [error]
-    W = warning : WarningImage = warning : Alert = warning : Exclamation = warning
-    Question = question_and_answer : Default_Question = question_and_answer : Clock = question_and_answer
+    I = information
+    Asterisk = information
+    Default_Notification = information
+    CheckImage = check
+    Success = check
+    Tick_Green = check
+    StopImage = [stop]
+    Stop_Red = [stop]
+    Stop_Renamed = [stop]
+    ErrorStop = [stop]
+    Critical = [stop]
+    E = [error]
+    ErrorImage = [error]
+    Default_Error = [error]
+    ws_Error = [error]
+    Bug = [error]
+    W = warning
+    WarningImage = warning
+    Alert = warning
+    Exclamation = warning
+    Question = question_and_answer
+    Default_Question = question_and_answer
+    Clock = question_and_answer
   End Enum
 
   Function ESSMessage(Optional ByVal DialogType As DialogType = DialogType.OKOnly, Optional ByVal DialogTitle As String = "", Optional ByVal DialogText As String = "", Optional ByVal DialogImage As DialogImage = DialogImage.information, Optional ByVal HelpFilePath As String = "", Optional ByVal HelpFileTopicID As String = "") As System.Windows.Forms.DialogResult

@@ -208,22 +208,6 @@ Public Class CisRecordsTests
                     End Function)
     End Sub
 
-    ''' <summary>Mono binds its WinForms synchronisation context to the first UI thread of the process, so an await on a later
-    ''' test thread resumes through the form instead.</summary>
-    Private NotInheritable Class FormContext
-        Inherits Threading.SynchronizationContext
-        Private ReadOnly target As Control
-        Friend Sub New(form As Control)
-            target = form
-        End Sub
-        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
-            target.BeginInvoke(d, state)
-        End Sub
-        Public Overrides Function CreateCopy() As Threading.SynchronizationContext
-            Return Me
-        End Function
-    End Class
-
     <Fact>
     Public Sub AgentAuthorisationPractisesOfflineThenReachesCodeAcceptedOnTheStandIn()
         WithProfile(Profile, Function(home)
@@ -263,7 +247,6 @@ Public Class CisRecordsTests
                                                 ("The code was accepted", Sub() form.Close())})
                                             Dim timer As New Timer With {.Interval = 200}
                                             AddHandler timer.Tick, Sub()
-                                                                       Threading.SynchronizationContext.SetSynchronizationContext(New FormContext(form))
                                                                        Dim boxes = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                                                        boxes.ForEach(Sub(box) box.DialogResult = DialogResult.Yes)
                                                                        Dim poll = Find(Of Button)(form, Function(b) b.Text = "Check pending response")

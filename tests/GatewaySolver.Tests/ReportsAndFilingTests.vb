@@ -35,35 +35,6 @@ Public Class ReportsAndFilingTests
         timer.Start()
     End Sub
 
-    ''' <summary>Posts awaited work back to the thread that made it. Mono's own context posts it to the first UI thread of the
-    ''' process, which is gone once an earlier test's screen has closed.</summary>
-    Private NotInheritable Class ThreadContext
-        Inherits Threading.SynchronizationContext
-        Private ReadOnly target As New Control()
-
-        Friend Sub New()
-            target.CreateControl()
-        End Sub
-
-        Public Overrides Sub Post(work As Threading.SendOrPostCallback, state As Object)
-            target.BeginInvoke(work, state)
-        End Sub
-    End Class
-
-    ''' <summary>OnStaThread with the screen thread's own context for awaited work.</summary>
-    Private Shared Function OnUiThread(Of T)(work As Func(Of T)) As T
-        Dim install = WindowsFormsSynchronizationContext.AutoInstall
-        WindowsFormsSynchronizationContext.AutoInstall = False
-        Try
-            Return OnStaThread(Function()
-                                   Threading.SynchronizationContext.SetSynchronizationContext(New ThreadContext())
-                                   Return work()
-                               End Function)
-        Finally
-            WindowsFormsSynchronizationContext.AutoInstall = install
-        End Try
-    End Function
-
     ''' <summary>Lets the screen work (replies, polls, other windows) until ready holds or 30 seconds pass.</summary>
     Private Shared Sub WaitFor(ready As Func(Of Boolean))
         Dim deadline = Date.UtcNow.AddSeconds(30)
@@ -201,7 +172,7 @@ Public Class ReportsAndFilingTests
                                receipts.Add(f.Text & ": " & Find(Of TextBox)(f, "FilingReceipt").Text)
                                f.Close()
                            End Sub
-                       OnUiThread(Function()
+                       OnStaThread(Function()
                                        Using accounts As New CompaniesHouseAccountsForm
                                            Answering(accounts, New Dictionary(Of String, Action(Of Form)) From {
                                                {"CompaniesHouseAccountsForm", Sub(f)
@@ -270,7 +241,7 @@ Public Class ReportsAndFilingTests
                                outcomes.Add(Find(Of TextBox)(f, "Outcome").Text)
                                f.Close()
                            End Sub
-                       OnUiThread(Function()
+                       OnStaThread(Function()
                                        For Each act In {listing, reopen}
                                            Using form As New EcSalesListForm
                                                Answering(form, New Dictionary(Of String, Action(Of Form)) From {

@@ -39,21 +39,9 @@ Public Class ShellTests
         File.Delete(openLog)
     End Sub
 
-    ''' <summary>
-    ''' Mono's WindowsFormsSynchronizationContext posts every Await continuation and next-launch notice through one
-    ''' static control, made on the first UI thread of the process; the calling test thread takes it over.
-    ''' </summary>
-    Private Shared Sub ClaimSynchronization()
-        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(WindowsFormsSynchronizationContext).TypeHandle)
-        Dim marshal As New Control()
-        marshal.CreateControl()
-        GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, marshal)
-    End Sub
-
     ''' <summary>Runs the program's start with these launch options; each named window is answered once it opens.</summary>
     Private Shared Sub RunProgram(arguments As String(), ParamArray answers As (Form As String, Answer As Action(Of Form))())
         OnStaThread(Function()
-                        ClaimSynchronization()
                         For Each item In answers
                             WhenOpen(item.Form, item.Answer)
                         Next

@@ -8,6 +8,7 @@ Friend Module UiRunner
         Dim failure As Exception = Nothing
         Dim thread As New Threading.Thread(Sub()
                                                Try
+                                                   ClaimSynchronization()
                                                    result = work()
                                                Catch ex As Exception
                                                    failure = ex
@@ -20,6 +21,17 @@ Friend Module UiRunner
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Return result
     End Function
+
+    ''' <summary>
+    ''' Mono's WindowsFormsSynchronizationContext posts every Await continuation and next-launch notice through one
+    ''' static control, made on the first UI thread of the process; each screen thread takes it over.
+    ''' </summary>
+    Private Sub ClaimSynchronization()
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(WindowsFormsSynchronizationContext).TypeHandle)
+        Dim marshal As New Control()
+        marshal.CreateControl()
+        GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, marshal)
+    End Sub
 
     ''' <summary>Calls answer with the first open form of the given type name, on the UI thread.</summary>
     Friend Sub WhenOpen(formTypeName As String, answer As Action(Of Form))
