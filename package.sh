@@ -18,7 +18,7 @@ cp 002_GatewaySolver/src/GatewaySolver.private.config "$new/"
 { echo '<upgrade source="2.95.1.1" target="2.96.0.0" inputs="Release">'
   for n in "${names[@]}"; do echo "  <file name=\"$n\" before=\"$(sha "$old/$n")\" after=\"$(sha "$new/$n")\" />"; done
   echo '</upgrade>'; } > "$pkg/UpgradeManifest.xml"
-# clean.msi stands in for the Windows Installer package: a tar that stubs/msiexec unpacks into Program Files.
+# clean.msi stands in for the Windows Installer package: a tar that stubs/Shell/msiexec.exe unpacks into Program Files.
 tar -cf "$pkg/clean.msi" --sort=name --mtime=@0 --owner=0 --group=0 --numeric-owner \
   --transform 's,^,WelbeMex/Gateway Solver/,' -C "$new" "${names[@]}"
 build 003_part/src/local-upgrade.csproj

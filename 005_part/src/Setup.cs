@@ -23,7 +23,7 @@ internal sealed class Setup : Form {
     /// This is the only folder a fresh install targets, and FindExisting checks it before it reads
     /// the registry.
     /// </summary>
-    private static readonly string DefaultPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "WelbeMex", "Gateway Solver");
+    private static readonly string DefaultPath = Path.Combine(ProgramFiles(), "WelbeMex", "Gateway Solver");
     private static readonly Color Ink = Color.FromArgb(24, 49, 82);
     private static readonly Color Accent = Color.FromArgb(37, 81, 145);
     private const string DesktopName = "Gateway Solver.exe";
@@ -174,7 +174,7 @@ internal sealed class Setup : Form {
             string registered = key == null ? null : key.GetValue("DisplayName") as string;
             // VAT Solver Pro counts as present only if its executable is at this fixed Program
             // Files path.
-            string vatPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "WelbeMex", "VAT Solver Pro", "VAT Solver Pro.exe");
+            string vatPath = Path.Combine(ProgramFiles(), "WelbeMex", "VAT Solver Pro", "VAT Solver Pro.exe");
             return CoexistenceNote(registered, File.Exists(vatPath), gatewayPresent);
         }
     }
@@ -189,6 +189,13 @@ internal sealed class Setup : Form {
             using (RegistryKey net = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full")) if (net == null || Convert.ToInt32(net.GetValue("Release", 0)) < 528040) throw new IOException("Install .NET Framework 4.8 or later before continuing.");
             using (var setup = new Setup(FindExisting())) return setup.ShowDialog() == DialogResult.OK ? 0 : 2;
         } catch (Exception e) { MessageBox.Show(e.GetBaseException().Message, "Gateway Solver Setup", MessageBoxButtons.OK, MessageBoxIcon.Warning); return 1; }
+    }
+
+    // Mono has no Program Files folder (GetFolderPath gives ""), so there the ProgramFiles
+    // variable, which Windows sets for that folder, names it.
+    private static string ProgramFiles() {
+        string path = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles);
+        return path != "" ? path : Environment.GetEnvironmentVariable("ProgramFiles") ?? "";
     }
 
     private static Label Caption(string title) { return new Label { Text = title, AutoSize = true, Padding = new Padding(0, 8, 0, 3), ForeColor = Ink }; }
@@ -276,7 +283,7 @@ internal sealed class Setup : Form {
     private static void Install() {
         // Repeats the check that RunChoice made before confirmation, at the moment of installing.
         if (FindExisting() != "" || !CanInstall(DefaultPath)) throw new IOException("A previous installation or other files were found. Select Update and choose the original program folder.");
-        string folder = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles);
+        string folder = ProgramFiles();
         // The staging folder name gets a new GUID, and CreateNew below fails rather than overwrite
         // an existing file.
         string stage = Path.Combine(folder, "GatewaySetup-" + Guid.NewGuid().ToString("N"));

@@ -9,6 +9,13 @@ Public Class PackageTests
     Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."))
     Private Shared ReadOnly Names As String() = {"QuabeLio.dll", "GatewaySolverAPI.dll", "DevComponents.DotNetBar2.dll",
         "Newtonsoft.Json.dll", "Gateway Solver.exe.config", "GatewaySolver.private.config", "Gateway Solver.exe"}
+    ''' <summary>Setup's Program Files under Mono (the ProgramFiles variable): an empty folder, set before Setup reads it.</summary>
+    Private Shared ReadOnly ProgramFiles As String = Path.Combine(Path.GetTempPath(), "pf-" & Guid.NewGuid().ToString("N"))
+
+    Shared Sub New()
+        Directory.CreateDirectory(ProgramFiles)
+        Environment.SetEnvironmentVariable("ProgramFiles", ProgramFiles)
+    End Sub
 
     Private Shared Function Packaged(name As String) As String
         Dim full = Path.Combine(Root, name)
@@ -141,6 +148,17 @@ Public Class PackageTests
         Assert.True(Holds(folder, "2.95.1.1"))
     End Sub
 
+    <Fact>
+    Public Sub SetupInstallsIntoAnEmptyProgramFilesFolderThroughItsDialogOnce()
+        Dim setup = Assembly.LoadFrom(Packaged("005_part/src/bin/Release/net48/Setup.exe"))
+        Dim folder = Path.Combine(ProgramFiles, "WelbeMex", "Gateway Solver")
+        Dim install = RunSetup(setup, 1, "Install", folder)
+        Assert.True(install.Code = 0, String.Join(" | ", install.Messages))
+        Assert.Contains("Gateway Solver 2.96 is ready. Open it as your usual Windows user.", install.Messages)
+        Assert.True(Holds(folder, "2.96.0.0"))
+        Assert.Contains("Use Update for an existing copy. Check the selected program folder.", RunSetup(setup, 1, "Install", folder).Messages)
+    End Sub
+
     ''' <summary>
     ''' Runs Setup's Main and answers as a person would: chooses the mode, browses to the folder, presses the
     ''' action button and Yes, then OK. A warning closes Setup, so Main returns nonzero and the messages tell why.
@@ -158,7 +176,8 @@ Public Class PackageTests
                                                        If Not browsed Then
                                                            browsed = True
                                                            AllControls(form).OfType(Of ComboBox)().First().SelectedIndex = mode
-                                                           Click(form, "Browse…")
+                                                           ' Install always targets Program Files, so only Update and Restore browse.
+                                                           If mode <> 1 Then Click(form, "Browse…")
                                                        ElseIf AllControls(form).OfType(Of TextBox)().First().Text = folder Then
                                                            form.Tag = action
                                                            Click(form, action)
