@@ -28,8 +28,15 @@ Public Class TextPrint
         MyBase.OnPrintPage(e)
         Dim remaining As String = _text.Substring(_position)
         Dim fitted, lines As Integer
-        e.Graphics.MeasureString(remaining, Font, e.MarginBounds.Size, StringFormat.GenericDefault, fitted, lines)
-        e.Graphics.DrawString(remaining, Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+        Dim bounds As RectangleF = e.MarginBounds
+        ' A printer page comes in hundredths of an inch, but Mono's printer output places text in points;
+        ' measuring and drawing the page in points keeps each line inside the margins.
+        If e.Graphics.PageUnit <> GraphicsUnit.Pixel Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            bounds = New RectangleF(bounds.X * 0.72F, bounds.Y * 0.72F, bounds.Width * 0.72F, bounds.Height * 0.72F)
+        End If
+        e.Graphics.MeasureString(remaining, Font, bounds.Size, StringFormat.GenericDefault, fitted, lines)
+        e.Graphics.DrawString(remaining, Font, Brushes.Black, bounds, StringFormat.GenericDefault)
         _position += fitted
         ' A page that fits nothing ends the run rather than printing blank pages forever.
         e.HasMorePages = fitted > 0 AndAlso _position < _text.Length

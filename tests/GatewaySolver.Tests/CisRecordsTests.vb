@@ -80,7 +80,7 @@ Public Class CisRecordsTests
 
     <Fact>
     Public Sub StatementsFromAnAcceptedReturnPrintToPdfThroughCups()
-        Dim pdfFolder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"), started = Date.Now.AddSeconds(-1)
+        Dim started = Date.Now.AddSeconds(-1)
         Dim printers = Drawing.Printing.PrinterSettings.InstalledPrinters.Cast(Of String)().ToList()
         Assert.True(printers.Contains("PDF"), "Start cupsd and add the cups-pdf printer PDF (see the report of .ci/run).")
         WithProfile(Profile, Function(home)
@@ -106,7 +106,32 @@ Public Class CisRecordsTests
                                     End Function)
                         Return True
                     End Function)
-        Dim pdf As String = Nothing
+        Dim pages = PrintedPdf(started).Split(ChrW(12))
+        Assert.Matches("John Smith[\s\S]*Gross amount paid excluding VAT \(A\) +£1,500\.00[\s\S]*Amount payable \(A less B\) +£1,240\.00", pages(0))
+        Assert.Matches("Anna Jones[\s\S]*V1234567890A[\s\S]*Amount deducted \(B\) +£270\.00[\s\S]*Amount payable \(A less B\) +£730\.00", pages(1))
+    End Sub
+
+    <Fact>
+    Public Sub Cis300ReceiptPrintsEveryLineWholeToPdf()
+        Dim started = Date.Now.AddSeconds(-1)
+        Dim receipt = "HMRC received the CIS300 monthly return for the tax month ending 05/01/2027 with document ref: 123/HG45678 at 22.18 on 15/12/2026, correlation ID 8D5A3F0C1B2E4A6D9F7C3B1A0E2D4C6B, and the IRmark was: QWERTYUIOPASDFGHJKLZXCVBNM234567"
+        OnStaThread(Function()
+                        Using form As New MonthlyReturnSuccess
+                            form.SetText(receipt)
+                            form.Show()
+                            form.btnPrintReceipt.PerformClick()
+                        End Using
+                        Return True
+                    End Function)
+        Dim printed = PrintedPdf(started)
+        For Each word In ("CIS300 Monthly Return Success Receipt " & receipt).Split(" "c)
+            Assert.Contains(word, printed)
+        Next
+    End Sub
+
+    ''' <summary>The text of the PDF that cups-pdf writes to ~/PDF for a print started after started; the file is removed.</summary>
+    Private Shared Function PrintedPdf(started As Date) As String
+        Dim pdfFolder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"), pdf As String = Nothing
         For wait = 1 To 60
             pdf = If(Directory.Exists(pdfFolder), Directory.GetFiles(pdfFolder, "*.pdf").FirstOrDefault(Function(file) IO.File.GetLastWriteTime(file) >= started), Nothing)
             If pdf IsNot Nothing Then Exit For
@@ -114,11 +139,10 @@ Public Class CisRecordsTests
         Next
         Assert.NotNull(pdf)
         Threading.Thread.Sleep(1000)
-        Dim pages = Run("pdftotext", "-layout", pdf, "-").Split(ChrW(12))
-        Assert.Matches("John Smith[\s\S]*Gross amount paid excluding VAT \(A\) +£1,500\.00[\s\S]*Amount payable \(A less B\) +£1,240\.00", pages(0))
-        Assert.Matches("Anna Jones[\s\S]*V1234567890A[\s\S]*Amount deducted \(B\) +£270\.00[\s\S]*Amount payable \(A less B\) +£730\.00", pages(1))
+        Dim text = Run("pdftotext", "-layout", pdf, "-")
         File.Delete(pdf)
-    End Sub
+        Return text
+    End Function
 
     <Fact>
     Public Sub Cis132YearIsSavedReopenedAndExported()
