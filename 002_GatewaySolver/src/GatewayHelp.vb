@@ -643,7 +643,10 @@ Module GatewayHelp
         End If
 
         Try
-            Process.Start(New ProcessStartInfo(address.AbsoluteUri) With {.UseShellExecute = True})
+            Dim start As New ProcessStartInfo(address.AbsoluteUri) With {.UseShellExecute = True}
+            ' Mono cannot shell-open an address itself; the desktop's opener (xdg-open) takes it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then start = New ProcessStartInfo("xdg-open", """" & address.AbsoluteUri & """") With {.UseShellExecute = False}
+            Process.Start(start)
             Return True
 
             ' No surprise if the default browser rejects the request.
@@ -676,7 +679,9 @@ Module GatewayHelp
             ' True then keeps the key from reaching the form, so the page opens once. Every other
             ' case returns False.
             If message.Msg = &H100 AndAlso Control.ModifierKeys = Keys.None AndAlso TopicFor(window) IsNot Nothing Then
-                ShowPage(window)
+                ' The page opens after the filter returns: Mono never ends a modal loop started inside
+                ' a message filter of a modal window's loop.
+                window.BeginInvoke(New Action(Of Form)(AddressOf ShowPage), window)
                 Return True
             End If
 

@@ -441,7 +441,10 @@ Friend Class Hmrc1046Form
     Private Sub OpenOfficial()
         Dim target = If(current.TestService, TestUrl, If(operatorRole.SelectedIndex = 1, AuthorityUrl, SignInUrl))
         Try
-            Process.Start(New ProcessStartInfo(target) With {.UseShellExecute = True})
+            Dim start As New ProcessStartInfo(target) With {.UseShellExecute = True}
+            ' Mono cannot shell-open an address itself; the desktop's opener (xdg-open) takes it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then start = New ProcessStartInfo("xdg-open", """" & target & """") With {.UseShellExecute = False}
+            Process.Start(start)
         Catch ex As ComponentModel.Win32Exception
             ' If nothing can open the address, it is shown in a message box so the user can open
             ' it by hand.

@@ -193,7 +193,7 @@ Public Class ShellTests
     End Sub
 
     <Fact>
-    Public Sub NoticesHelpAndHelpWithThisPageShowTheEmbeddedArticles()
+    Public Sub NoticesHelpHelpWithThisPageAndF1OnADialogShowTheEmbeddedArticles()
         Dim shown As New List(Of String)
         Dim read As Action(Of Form) = Sub(window)
                                           shown.Add(CType(window, HelpArticleWindow).Article & ": " & window.Controls.Find("ArticleBody", True)(0).Text.Split({vbLf}, StringSplitOptions.None)(0))
@@ -201,7 +201,22 @@ Public Class ShellTests
                                       End Sub
         Home(Sub(menu) Click(menu, "Notices and &Reminders Service help"), ("HelpArticleWindow", read))
         Home(Sub(menu) menu.Menu.MenuItems.Cast(Of MenuItem)().Single(Function(item) item.Text = "&Help with this page").PerformClick(), ("HelpArticleWindow", read))
-        Assert.Equal({"receiving-paye-notices: Receiving PAYE notices", "gateway-solver-home: Gateway Solver home"}, shown)
+        ' F1 on a modal dialog: the article closes again and leaves the dialog working (OnStaThread's time limit fails a hang).
+        Home(Sub(menu) Click(menu, "Employment &intermediaries"),
+             ("IntermediariesReportForm", AddressOf PressF1),
+             ("HelpArticleWindow", Sub(window)
+                                       read(window)
+                                       WhenOpen("IntermediariesReportForm", Sub(dialog) dialog.Close())
+                                   End Sub))
+        Assert.Equal({"receiving-paye-notices: Receiving PAYE notices", "gateway-solver-home: Gateway Solver home", "prepare-hmrc-reports: Prepare HMRC reports"}, shown)
+    End Sub
+
+    ''' <summary>Puts an F1 key press in the window's message queue, as the keyboard does (Mono's XplatUI.PostMessage).</summary>
+    Private Shared Sub PressF1(window As Form)
+        Dim xplat = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim post = xplat.GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing,
+                                   {GetType(IntPtr), GetType(Form).Assembly.GetType("System.Windows.Forms.Msg"), GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        post.Invoke(Nothing, {window.Handle, [Enum].ToObject(post.GetParameters()(1).ParameterType, &H100), New IntPtr(Keys.F1), IntPtr.Zero})
     End Sub
 
     <Fact>
@@ -222,6 +237,8 @@ Public Class ShellTests
                              End Sub),
                    ("HelpArticleWindow", Sub(notes)
                                              found.Add(CType(notes, HelpArticleWindow).Article)
+                                             Dim links = AllControls(notes).OfType(Of ToolStrip)().SelectMany(Function(strip) strip.Items.OfType(Of ToolStripDropDownButton)()).Single()
+                                             links.DropDownItems.Cast(Of ToolStripItem)().Single(Function(item) item.Text = "Open published article").PerformClick()
                                              notes.Close()
                                          End Sub),
                    ("MyAccount", Sub(account)
@@ -238,11 +255,14 @@ Public Class ShellTests
                    ("Hmrc1046Form", Sub(support)
                                         Click(support, "&Copy support summary")
                                         found.Add(Clipboard.GetText().Split({Environment.NewLine}, StringSplitOptions.None)(4))
+                                        Click(support, "Open &HMRC guidance")
                                         support.Close()
                                     End Sub))
         Assert.Equal({"Version 2.96.0.0", "gateway-solver-release-notes",
                       "Contoso returned no company registrations for this machine code. If you expected a registration, contact Contoso support.",
                       "Environment=Test"}, found)
+        Assert.Equal({"https://support.example/hc/en-us/articles/29273044685201-Gateway-Solver-Release-Notes",
+                      "https://www.gov.uk/guidance/basic-guide-for-xml-software-developers"}, Lines(openLog, 2))
     End Sub
 
     <Fact>

@@ -63,6 +63,8 @@ Friend Module AccountDialogSupport
         Dim address As String = "mailto:sales@tamarind.example?subject=" & Uri.EscapeDataString(subject)
         Try
             Dim startInfo As New ProcessStartInfo(address) With {.UseShellExecute = True}
+            ' Mono cannot shell-open an address itself; the desktop's opener (xdg-open) takes it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then startInfo = New ProcessStartInfo("xdg-open", """" & address & """") With {.UseShellExecute = False}
             If IsOfflinePreview Then
                 Dim shell = TryCast(AppDomain.CurrentDomain.GetData("GatewaySolver.PreviewShell"), Action(Of ProcessStartInfo))
                 ' In preview with no shell hook, nothing opens and no message is shown.
