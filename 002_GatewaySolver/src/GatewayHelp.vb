@@ -679,8 +679,8 @@ Module GatewayHelp
             ' True then keeps the key from reaching the form, so the page opens once. Every other
             ' case returns False.
             If message.Msg = &H100 AndAlso Control.ModifierKeys = Keys.None AndAlso TopicFor(window) IsNot Nothing Then
-                ' The page opens after the filter returns: Mono never ends a modal loop started inside
-                ' a message filter of a modal window's loop.
+                ' The page opens after the filter returns, so its modal loop does not start inside this
+                ' filter of a modal window's loop, which Mono may not end.
                 window.BeginInvoke(New Action(Of Form)(AddressOf ShowPage), window)
                 Return True
             End If
