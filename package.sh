@@ -2,7 +2,8 @@
 # Package step, run before ./test.sh: builds Gateway Solver 2.96.0.0 and a 2.95.1.1 baseline of the same
 # source into obj/package, embeds the seven 2.96 files and their manifest in local-upgrade.exe, writes the
 # digests of update.exe, clean.msi and the desktop exe into 005_part/src/Digests.cs and builds Setup.exe.
-# Then writes the registry values Setup reads into Mono's registry (Windows holds them on a real PC).
+# Then writes the registry values Setup reads into Mono's registry (Windows holds them on a real PC), and
+# installs the Win32 host stand-in (libwin32host.so) into /usr/local/lib for copies that Setup installs.
 set -euo pipefail
 cd "$(dirname "$0")"
 pkg=obj/package old=obj/package/2.95.1.1 new=obj/package/2.96.0.0
@@ -26,6 +27,8 @@ cp 003_part/src/bin/Release/net48/local-upgrade.exe "$pkg/update.exe"
 sed -i -E "s/(Update = \")[0-9A-F]{64}/\1$(sha $pkg/update.exe)/; s/(Clean = \")[0-9A-F]{64}/\1$(sha $pkg/clean.msi)/; \
 s/(Desktop = \")[0-9A-F]{64}/\1$(sha "$new/Gateway Solver.exe")/" 005_part/src/Digests.cs
 build 005_part/src/Setup.csproj
+# On Windows user32/gdi32 come with the host; here their stand-in does, since clean.msi holds only the seven files.
+install -m 755 "$new/libwin32host.so" /usr/local/lib/ && ldconfig
 mono 003_part/src/bin/Release/net48/local-upgrade.exe verify-package
 # The .NET 4.8 Release value and the 2.95 uninstall entry; FindExisting reads only drive-letter paths.
 reg=${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/microsoft
