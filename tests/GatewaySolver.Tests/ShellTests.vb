@@ -83,12 +83,12 @@ Public Class ShellTests
         Return CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
     End Function
 
-    ''' <summary>The lines of a stand-in's log once it holds count lines (or after 10 seconds).</summary>
+    ''' <summary>The lines of a stand-in's log once it holds count lines (or after 10 seconds), sorted: each opener runs as its own process, so they may write in any order.</summary>
     Private Shared Function Lines(log As String, count As Integer) As String()
         Dim deadline = Date.Now.AddSeconds(10)
         Do
             Dim found = If(File.Exists(log), File.ReadAllLines(log), {})
-            If found.Length >= count OrElse Date.Now > deadline Then Return found
+            If found.Length >= count OrElse Date.Now > deadline Then Return found.OrderBy(Function(line) line, StringComparer.Ordinal).ToArray()
             Threading.Thread.Sleep(100)
         Loop
     End Function
@@ -186,9 +186,9 @@ Public Class ShellTests
                                              box.DialogResult = DialogResult.Yes
                                          End Sub))
         Assert.StartsWith("HMRC withdrew employer National Insurance number verification requests", question)
-        Assert.Equal({"https://www.gov.uk/hmrc-internal-manuals/paye-manual/paye55030",
-                      "https://help.vendor.example/hc/en-us/categories/200038786-Gateway-Solver-Knowledgebase",
+        Assert.Equal({"https://help.vendor.example/hc/en-us/categories/200038786-Gateway-Solver-Knowledgebase",
                       "https://help.vendor.example/hc/en-us/requests/new",
+                      "https://www.gov.uk/hmrc-internal-manuals/paye-manual/paye55030",
                       "mailto:support@vendor.example?subject=Gateway%20Solver%20feedback"}, Lines(openLog, 4))
     End Sub
 
