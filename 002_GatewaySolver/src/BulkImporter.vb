@@ -100,9 +100,10 @@ Public Class BulkImporter
     End Sub
 
     Private Sub BulkImporter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim g As Graphics = CreateGraphics()
-        ' At 144 DPI the factor is 144 / 96 = 1.5, so all controls grow by half.
-        Scale(g.DpiX / 96.0F)
+        Using g As Graphics = CreateGraphics()
+            ' At 144 DPI the factor is 144 / 96 = 1.5, so all controls grow by half.
+            Scale(g.DpiX / 96.0F)
+        End Using
     End Sub
 
 End Class
