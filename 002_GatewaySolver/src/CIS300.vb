@@ -52,12 +52,12 @@ Public Class CIS300
 	End Property
 
 	''' <summary>
-	''' The setter stores "1" for True and clears the field for False. The getter converts the
-	''' stored string back with CBool.
+	''' The setter stores "1" for True and clears the field for False. The getter returns False
+	''' for a cleared field and converts any other stored string back with CBool.
 	''' </summary>
 	Public Property GatewayTest() As Boolean
 		Get
-            Return CBool(MessageDetails.GatewayTest)
+            Return Not String.IsNullOrEmpty(MessageDetails.GatewayTest) AndAlso CBool(MessageDetails.GatewayTest)
 		End Get
 		Set(ByVal Value As Boolean)
 			If Value = True Then
@@ -215,6 +215,7 @@ Public Class CIS300
         TaxOfficeReference.Value = My.Settings.HMRCTaxOfficeReference
         Dim irm As CISReturn.IRheaderIRmarkType = Nothing
         irm = CISReturn.IRheaderIRmarkType.generic
+        If IRmark Is Nothing Then IRmark = New CISReturn.IRheaderIRmark
         IRmark.Type = irm
         IRmark.Value = ""
         With IRheader
