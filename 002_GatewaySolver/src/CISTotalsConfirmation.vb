@@ -38,6 +38,7 @@ Public Class CISTotalsConfirmation
         ' Scales all controls by horizontal DPI over 96, so at 144 DPI the form grows by 1.5.
         Dim dGraph As Graphics = Me.CreateGraphics
         Me.Scale(dGraph.DpiX / 96)
+        dGraph.Dispose()
     End Sub
 
 
