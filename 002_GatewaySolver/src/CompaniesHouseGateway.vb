@@ -304,9 +304,9 @@ Friend NotInheritable Class CompaniesHouseGateway
         ' The company type comes from the number's first characters. "01234567" gives "EW",
         ' "R1234567" gives "R", and "SC123456" gives "SC".
         Dim partner = If(Char.IsDigit(scoped(0)), "EW", If(scoped(0) = "R"c, "R", scoped.Substring(0, 2)))
-        ' Only "EW" keeps the full number. Other types strip their prefix, so "SC123456" becomes
-        ' "123456" and "R1234567" becomes "1234567".
-        Dim siteNumber = If(partner = "EW", scoped, scoped.Substring(partner.Length))
+        ' Every type keeps the full registered number, prefix included, so "SC123456" stays
+        ' "SC123456" and "R1234567" stays "R1234567".
+        Dim siteNumber = scoped
         Dim header As XElement = New XElement(HeaderNs + "FormHeader",
             New XElement(HeaderNs + "CompanyNumber", siteNumber),
             New XElement(HeaderNs + "CompanyType", partner),

@@ -44,8 +44,7 @@ Module CompaniesHouse
                     Dim formHeader = form?.Element(Header + "FormHeader")
                     Dim submission = CStr(formHeader?.Element(Header + "SubmissionNumber"))
                     If submission Is Nothing Then Return Reply(operation, tx, test, "error", Nothing, "9999", "The accounts submission has no form header.")
-                    Dim type = CStr(formHeader.Element(Header + "CompanyType"))
-                    Dim company = If(type = "EW", "", type) & CStr(formHeader.Element(Header + "CompanyNumber"))
+                    Dim company = CStr(formHeader.Element(Header + "CompanyNumber"))
                     Filings(Presenter & "|" & submission) = New XElement(Ch + "Status",
                         New XElement(Ch + "SubmissionNumber", submission), New XElement(Ch + "CompanyNumber", company),
                         New XElement(Ch + "StatusCode", If(Readable(CStr(form.Element(Header + "Document")?.Element(Header + "Data")), company), "ACCEPT", "REJECT")))

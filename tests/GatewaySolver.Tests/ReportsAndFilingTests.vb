@@ -423,6 +423,11 @@ Public Class ReportsAndFilingTests
                            ' A status naming another company is not taken as this filing's decision.
                            Assert.Equal("Unknown", gateway.StatusAsync(row.@reference, "09876542").Result.Outcome)
                            Assert.Equal("Accepted", history.SaveOutcome(row, "STANDIN0001", gateway.StatusAsync(row.@reference, "09876543").Result, False).@state)
+                           ' A number with a prefix is sent and confirmed whole: "SC876543", not "876543".
+                           Dim scottishAccounts = Text.Encoding.UTF8.GetBytes(Text.Encoding.UTF8.GetString(accounts).Replace("09876543", "SC876543"))
+                           Dim scottish = history.Reserve("Test", "STANDIN0001", "SC876543", "Harrier Joinery Ltd", #2025-04-01#, #2026-03-31#, AccountsReviewer.Micro, CompaniesHouseFilingHistory.Digest(scottishAccounts))
+                           history.SaveOutcome(scottish, "STANDIN0001", gateway.SubmitAsync(scottish.@reference, "SC876543", "Harrier Joinery Ltd", "HJ4821", #2026-03-31#, scottishAccounts, #2026-06-12#).Result, True)
+                           Assert.Equal("Accepted", history.SaveOutcome(scottish, "STANDIN0001", gateway.StatusAsync(scottish.@reference, "SC876543").Result, False).@state)
                        End Using
                        Return True
                    End Function)
