@@ -404,13 +404,13 @@ Public Class FileImport
                         End If
 
 
-                        ' The second set reads codes with a .2 suffix and is addressed by the
-                        ' fixed index 1.
+                        ' The second set reads codes with a .2 suffix and is addressed as the
+                        ' entry just added.
                         If FindField("79.2", headerRow, fields) <> "" Then
 
 
                             .NIlettersAndValues.Add(New RTI.Model.NIlettersAndValues)
-                            With .NIlettersAndValues(1)
+                            With .NIlettersAndValues(.NIlettersAndValues.Count - 1)
 
                                 If FindField("82.2", headerRow, fields) <> "" Then
                                     .AtLEL = FormatNumber(FindField("82.2", headerRow, fields))
@@ -593,21 +593,19 @@ Public Class FileImport
 
                             End With
 
-                            'FINALLY got to the directors NI
-                            If FindField("84A", headerRow, fields) <> "" Then
+                        End If
 
-                                ' Because this block sits inside the 79.4 test, NILiability is
-                                ' built only for rows that carry both a fourth NI letter and a
-                                ' value in 84A. DirectorsNIC and TaxWkOfApptOfDirector take the
-                                ' raw text.
-                                .NILiability = New RTI.Model.NILiability
+                        'FINALLY got to the directors NI
+                        If FindField("84A", headerRow, fields) <> "" Then
 
-                                With .NILiability
-                                    .DirectorsNIC = FindField("84A", headerRow, fields)
-                                    .TaxWkOfApptOfDirector = FindField("84B", headerRow, fields)
-                                End With
-                            End If
+                            ' NILiability is built for any row that carries a value in 84A.
+                            ' DirectorsNIC and TaxWkOfApptOfDirector take the raw text.
+                            .NILiability = New RTI.Model.NILiability
 
+                            With .NILiability
+                                .DirectorsNIC = FindField("84A", headerRow, fields)
+                                .TaxWkOfApptOfDirector = FindField("84B", headerRow, fields)
+                            End With
                         End If
 
                         ' LeavingDate is set only when 41 is filled.
@@ -716,8 +714,7 @@ Public Class FileImport
 
                     Catch ex As Exception
                         ' The message goes to Globals.LogThis and a fallback date is computed.
-                        ' RelatedTaxYear is not written on this path, so it keeps whatever an
-                        ' earlier row set, or its default.
+                        ' RelatedTaxYear is then taken from that fallback date.
                         Globals.LogThis(ex.Message.ToString)
                         ' Before April, the sixth of April of the previous calendar year is passed
                         ' to Globals.CurrentIRPeriod; from April on, that of the current year is
@@ -727,6 +724,7 @@ Public Class FileImport
                         Else
                             DateField = Globals.CurrentIRPeriod(New Date(Now.Year, 4, 6))
                         End If
+                        myEmployerPaymentSummary.RelatedTaxYear = Year(DateField.Value) - 2000 & "-" & Year(DateField.Value) - 1999
 
                     End Try
 
