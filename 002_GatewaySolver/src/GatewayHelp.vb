@@ -180,7 +180,8 @@ Module GatewayHelp
         ' Iterates a snapshot, so a form opened or closed while attaching cannot invalidate the
         ' enumeration of OpenForms.
         For Each window In Application.OpenForms.Cast(Of Form)().ToArray()
-            Attach(window)
+            ' Attach changes the form's menu, icon and size, so only forms this thread owns are attached.
+            If Not window.InvokeRequired Then Attach(window)
         Next
     End Sub
 
