@@ -61,7 +61,7 @@ Public Module Globals
     ''' Blocks the calling thread, including the UI thread when called from a form; Pause converts
     ''' seconds into the milliseconds it takes.
     ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     ''' <summary>
     ''' When True, LogThis returns without writing; ReportException, LogThisForced and the audit
@@ -195,6 +195,18 @@ Public Module Globals
                 Case MessageType.HMRC_PAYE_RTI_FPS
 
                     sTemp = XMLCreation.XMLCREATE_DELETEREQUEST(XMLString, "HMRC-PAYE-RTI-FPS", CorrelationID, My.Settings.GATEWAYSenderID, My.Settings.HMRCTaxOfficeNumber, My.Settings.HMRCTaxOfficeReference, ReleaseConfiguration.VendorId).OuterXml
+
+                Case MessageType.HMRC_PAYE_RTI_EPS
+
+                    sTemp = XMLCreation.XMLCREATE_DELETEREQUEST(XMLString, "HMRC-PAYE-RTI-EPS", CorrelationID, My.Settings.GATEWAYSenderID, My.Settings.HMRCTaxOfficeNumber, My.Settings.HMRCTaxOfficeReference, ReleaseConfiguration.VendorId).OuterXml
+
+                Case MessageType.HMRC_PAYE_RTI_EAS
+
+                    sTemp = XMLCreation.XMLCREATE_DELETEREQUEST(XMLString, "HMRC-PAYE-RTI-EAS", CorrelationID, My.Settings.GATEWAYSenderID, My.Settings.HMRCTaxOfficeNumber, My.Settings.HMRCTaxOfficeReference, ReleaseConfiguration.VendorId).OuterXml
+
+                Case MessageType.VAT100_UpToNovember2009
+
+                    sTemp = HmrcQueue.Request("HMCE-VATDEC-ORG-VAT100-STD", "delete", CorrelationID, "", "", My.Settings.TestMode, ReleaseConfiguration.VendorId, My.Settings.VATReg)
 
 
                 Case MessageType.VAT100_FromNovember2009
@@ -454,7 +466,7 @@ Public Module Globals
     ''' click returns 2, which is DialogResult.Cancel.
     ''' </summary>
     Public Function ShowMessageBox(ByVal Message As String, ByVal Caption As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OKCancel, Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.None) As DialogResult
-        Return MsgBox(Message, CType(Buttons, MsgBoxStyle), Caption)
+        Return MsgBox(Message, CType(Buttons, MsgBoxStyle) Or CType(Icon, MsgBoxStyle), Caption)
     End Function
 
     ''' <summary>
@@ -1181,6 +1193,7 @@ Public Module Globals
             Return sResults
 
         Catch ex As Exception
+            If oHttpWebResponse IsNot Nothing Then oHttpWebResponse.Close()
             oHttpWebResponse = Nothing
             oHttpRequest = Nothing
             Return ""
