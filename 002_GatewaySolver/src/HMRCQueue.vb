@@ -260,7 +260,7 @@ Friend Module HmrcQueue
         Leaf(status, "EndTimeStamp")
         ' SenderID is optional. When present, it must match the requested sender, ignoring
         ' case.
-        Dim returnedSender = Leaf(status, "SenderID")
+        Dim returnedSender = Leaf(status, "SenderID", False)
         If returnedSender <> "" AndAlso Not String.Equals(
             sender, returnedSender, StringComparison.OrdinalIgnoreCase) Then _
             Throw New QueueProblem("The returned message list belongs to a different Gateway user.")

@@ -485,6 +485,10 @@ Public Class ReportsAndFilingTests
                        Assert.Equal("HMRC reported an error (1046). Check the Gateway account, service and destination in Troubleshoot HMRC 1046.",
                                     problem(Sub() HmrcQueue.ListRows(list("wrong-password"), HmrcQueue.Monthly, "STANDIN-SENDER", True)))
                        Dim reply = list("standin-password")
+                       ' SenderID is optional in a list reply; one without it is still read.
+                       Dim withoutSender = XDocument.Parse(reply)
+                       withoutSender.Descendants().Single(Function(e) e.Name.LocalName = "SenderID" AndAlso e.Parent.Name.LocalName = "StatusReport").Remove()
+                       HmrcQueue.ListRows(withoutSender.ToString(), HmrcQueue.Monthly, "STANDIN-SENDER", True)
                        Assert.Equal("The returned message list belongs to a different Gateway user.", problem(Sub() HmrcQueue.ListRows(reply, HmrcQueue.Monthly, "OTHER-SENDER", True)))
                        Assert.Equal("HMRC returned a different message class. Check the selected service.", problem(Sub() HmrcQueue.ListRows(reply, HmrcQueue.Verification, "STANDIN-SENDER", True)))
                        Return True
