@@ -102,10 +102,10 @@ Friend Class HelpArticleWindow
                         ' A fence line toggles a monospace block.
                         inFence = Not inFence
                     ElseIf Not System.Text.RegularExpressions.Regex.IsMatch(line, "^\s*\|[ :|\-]+\|\s*$") Then
-                        Dim heading = line.StartsWith("# ", StringComparison.Ordinal)
-                        ' Any line starting "##" counts, whatever its depth, so "### Notes"
+                        Dim heading = Not inFence AndAlso line.StartsWith("# ", StringComparison.Ordinal)
+                        ' Any line outside a fence starting "##" counts, whatever its depth, so "### Notes"
                         ' becomes "Notes" at 12 pt bold.
-                        Dim subHeading = heading OrElse line.StartsWith("##", StringComparison.Ordinal)
+                        Dim subHeading = heading OrElse (Not inFence AndAlso line.StartsWith("##", StringComparison.Ordinal))
                         If subHeading Then line = line.TrimStart("#"c, " "c)
                         ' Every top-level heading resets the title, so the last one wins, e.g.
                         ' "Setup · Gateway Solver help".
