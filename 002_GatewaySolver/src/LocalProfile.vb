@@ -110,9 +110,12 @@ Public Class GatewaySettingsProvider
 
             Dim current = Convert.ToString(value.PropertyValue)
             Dim stored As String = String.Empty
-            ' A non-empty password is encrypted. An empty one with an unreadable record gets its
+            ' A value already in prefixed stored form is kept as it is. Any other non-empty
+            ' password is encrypted. An empty one with an unreadable record gets its
             ' old stored text back. Any other empty password is stored as an empty string.
-            If current.Length > 0 Then
+            If current.StartsWith(Prefix, StringComparison.Ordinal) Then
+                stored = current
+            ElseIf current.Length > 0 Then
                 Dim encrypted = ProtectedData.Protect(
                     Encoding.UTF8.GetBytes(current),
                     Nothing,

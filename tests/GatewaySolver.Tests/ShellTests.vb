@@ -138,6 +138,12 @@ Public Class ShellTests
         Settings.Reload()
         Assert.Equal({"Harbour Roofing Ltd", "9876543210", "STANDIN-SENDER", "standin-password", "12", "False"},
                      {Settings.CompanyName, Settings.UTR, Settings.GATEWAYSenderID, Settings.GATEWAYAuthenticationValue, CStr(Settings.MaxPollTimes), CStr(Settings.TestMode)})
+        ' An upgrade hands the provider the password as the earlier profile stored it, encrypted; it stays the same password.
+        Settings.GATEWAYAuthenticationValue = "GS-DPAPI-1:" & Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(Text.Encoding.UTF8.GetBytes("standin-password"), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Settings.Save()
+        Dim reader As New GatewaySettingsProvider()
+        reader.Initialize(Nothing, Nothing)
+        Assert.Equal("standin-password", reader.GetPropertyValues(Settings.Context, New System.Configuration.SettingsPropertyCollection From {Settings.Properties("GATEWAYAuthenticationValue")})("GATEWAYAuthenticationValue").PropertyValue)
     End Sub
 
     <Fact>
