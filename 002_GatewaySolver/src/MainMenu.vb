@@ -298,18 +298,21 @@ Public Class MainMenu
     End Sub
 
     Private Sub btnVAT100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVAT100.Click
-        Dim frmVAT100_Old As New VAT100_FromNovember
-        frmVAT100_Old.ShowDialog()
+        Using frmVAT100_Old As New VAT100_FromNovember
+            frmVAT100_Old.ShowDialog()
+        End Using
     End Sub
 
     Private Sub btnP45P46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP45P46.Click
-        Dim frmP45P46 As New P45P46BulkImporter
-        frmP45P46.ShowDialog()
+        Using frmP45P46 As New P45P46BulkImporter
+            frmP45P46.ShowDialog()
+        End Using
     End Sub
 
     Private Sub btnP11D_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP11D.Click
-        Dim frmP11d As New P11dBulkImportervb
-        frmP11d.ShowDialog()
+        Using frmP11d As New P11dBulkImportervb
+            frmP11d.ShowDialog()
+        End Using
     End Sub
 
     Private Sub lblTwitter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -338,14 +341,16 @@ Public Class MainMenu
 
     End Function
     Private Sub btnRTI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRTI.Click
-        Dim frmRTI As New PAYE_RTI
-        frmRTI.ShowDialog()
+        Using frmRTI As New PAYE_RTI
+            frmRTI.ShowDialog()
+        End Using
 
     End Sub
 
     Private Sub btnNVR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNVR.Click
-        Dim frmNVR As New NVR
-        frmNVR.ShowDialog()
+        Using frmNVR As New NVR
+            frmNVR.ShowDialog()
+        End Using
 
     End Sub
 
