@@ -34,9 +34,9 @@ Partial Public Class MonthlyReturn
         chooseEarlierPeriod.SetBounds(158, 6, 60, 28)
         ' Tab order puts the Earlier button straight after the period combo.
         chooseEarlierPeriod.TabIndex = cboMonthlyReturnPeriod.TabIndex + 1
-        ' The combo text must be exactly yyyy-MM-dd. ParseExact throws a FormatException for any
-        ' other form, including an empty or hand-typed value.
-        AddHandler chooseEarlierPeriod.Click, Sub() ConfirmPeriod(DateTime.ParseExact(cboMonthlyReturnPeriod.Text, "yyyy-MM-dd", CultureInfo.InvariantCulture), False)
+        ' The combo text must be exactly yyyy-MM-dd. Any other form,
+        ' including an empty value, shows a message instead of confirming a period.
+        AddHandler chooseEarlierPeriod.Click, Sub() ConfirmComboPeriod()
         GroupPanel2.Controls.Add(chooseEarlierPeriod)
         ' The prepared-month note sits 8 pixels below the EasyBuild button on the same tab page.
         preparedMonth.SetBounds(12, btnDoCIS300_EasyBuild.Bottom + 8, 520, 24)
@@ -81,6 +81,16 @@ Partial Public Class MonthlyReturn
             btnDoCIS300_EasyBuild.Enabled = False
             EasyBuild_timePoll.Enabled = True
             _resumePending = False
+        End If
+    End Sub
+
+    Private Sub ConfirmComboPeriod()
+        Dim period As DateTime
+        If DateTime.TryParseExact(cboMonthlyReturnPeriod.Text, "yyyy-MM-dd", CultureInfo.InvariantCulture, DateTimeStyles.None, period) Then
+            ConfirmPeriod(period, False)
+        Else
+            ESSMessage(DialogType.DisplayOKOnly, "Check CIS tax month",
+                "Enter the tax month as yyyy-mm-dd (e.g. 2007-05-05).", DialogImage.Stop)
         End If
     End Sub
 
