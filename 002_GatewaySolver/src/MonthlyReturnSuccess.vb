@@ -53,8 +53,9 @@ Public Class MonthlyReturnSuccess
         End Try
     End Sub
     Private Sub MonthlyReturnSuccess_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim g As Graphics = CreateGraphics()
-        ' At 144 DPI the factor is 1.5, so the 403 by 219 client area grows to about 604 by 328.
-        Scale(g.DpiX / 96.0F)
+        Using g As Graphics = CreateGraphics()
+            ' At 144 DPI the factor is 1.5, so the 403 by 219 client area grows to about 604 by 328.
+            Scale(g.DpiX / 96.0F)
+        End Using
     End Sub
 End Class
