@@ -137,13 +137,14 @@ Public Class P11Return
                     .BirthDateSpecified = True
                 End If
                 If dataP11D.Gender_9 <> "" Then
-                    Select Case dataP11D.Gender_9
+                    Select Case dataP11D.Gender_9.ToUpper
                         Case "M", "MALE"
                             .Gender = Gateway_Solver.EXB_2020_21.exb_GenderType.male
+                            .GenderSpecified = True
                         Case "F", "FEMALE"
                             .Gender = Gateway_Solver.EXB_2020_21.exb_GenderType.female
+                            .GenderSpecified = True
                     End Select
-                    .GenderSpecified = True
                 End If
                 ' Only the exact code "1.DIR" marks a director. Any other value leaves DirInd out
                 ' of the output entirely rather than writing a negative.
@@ -157,6 +158,7 @@ Public Class P11Return
             'Section H Loans
             Dim Loans As New Gateway_Solver.EXB_2020_21.P11DLoans : With Loans
                 .Type = EXB_2020_21.P11DLoansType.H
+                Dim loanIndex As Integer = 0
                 ' Scans every Section H row in the dataset and keeps those whose parent P11D row
                 ' has both this employer and this employee.
                 For Each loan As P11DP11D_b_Dataset.SectionHRow In m_P11DP11D_b_Dataset.SectionH.Rows
@@ -168,8 +170,9 @@ Public Class P11Return
                         ' amount is something other than blank or "0". For example, opening "0"
                         ' with closing "" is skipped, while opening "0" with closing "250" is
                         ' written.
-                        .Loan(0) = New Gateway_Solver.EXB_2020_21.P11DLoansLoan
-                        With .Loan(0)
+                        ReDim Preserve .Loan(loanIndex)
+                        .Loan(loanIndex) = New Gateway_Solver.EXB_2020_21.P11DLoansLoan
+                        With .Loan(loanIndex)
 
                             ' A blank joint-borrower count is written as "0" rather than left
                             ' empty.
@@ -221,6 +224,7 @@ Public Class P11Return
                             .CashEquivOrRelevantAmt.Value = CDec(FormatMonetaryValue(loan.SectionH_CashEquivilentOfLoans_59, False))
 
                         End With
+                        loanIndex += 1
 
                         ' Loans is attached only once a qualifying loan has been written, so an
                         ' employee whose loans are all zero has no Loans element.
@@ -261,13 +265,13 @@ Public Class P11Return
                         'If there is no data on the row, do not add this section
                         'The zeros have been added to catch any zero/null catches and then it should be all zeros anyway. Hence this 
                         'check vill vaildate if they totally not reported on then do not add, even if CSV has one or two zeros.
-                        If CInt(Othertype.SectionM_NonClass1A_1_AmountMadeGood_78) = 0 And
-                            CInt(Othertype.SectionM_NonClass1A_1_CashEquivilent_79) = 0 And
-                            CInt(Othertype.SectionM_NonClass1A_1_CostToYou_77) = 0 Then
+                        If CDbl(Othertype.SectionM_NonClass1A_1_AmountMadeGood_78) = 0 And
+                            CDbl(Othertype.SectionM_NonClass1A_1_CashEquivilent_79) = 0 And
+                            CDbl(Othertype.SectionM_NonClass1A_1_CostToYou_77) = 0 Then
                         Else
                             ' Item 1 is written unless its cost, amount made good and cash
-                            ' equivalent all convert to zero under CInt, which rounds, so "0.4"
-                            ' counts as zero. For example, cost "0", made good "" (now "0") and
+                            ' equivalent all convert to zero under CDbl, so "0.4" does not
+                            ' count as zero. For example, cost "0", made good "" (now "0") and
                             ' cash equivalent "120" give an item with CostOrAmtForgone 0, MadeGood
                             ' 0 and CashEquivOrRelevantAmt 120.
                             Dim other_a As New Gateway_Solver.EXB_2020_21.P11DOtherNonClass1A : With other_a
@@ -289,10 +293,8 @@ Public Class P11Return
                             bWriteSectionM = True
                         End If
 
-                        ' Item 2 uses the same all-zero test as item 1, except that cost and
-                        ' amount made good are converted with CDbl while the cash equivalent uses
-                        ' CInt.
-                        If Not (CDbl(Othertype.SectionM_NonClass1A_2_AmountMadeGood_82) = 0 And CInt(Othertype.SectionM_NonClass1A_2_CashEquivilent_83) = 0 And CDbl(Othertype.SectionM_NonClass1A_2_CostToYou_81) = 0) Then
+                        ' Item 2 uses the same all-zero test as item 1.
+                        If Not (CDbl(Othertype.SectionM_NonClass1A_2_AmountMadeGood_82) = 0 And CDbl(Othertype.SectionM_NonClass1A_2_CashEquivilent_83) = 0 And CDbl(Othertype.SectionM_NonClass1A_2_CostToYou_81) = 0) Then
 
                             Dim other_b As New Gateway_Solver.EXB_2020_21.P11DOtherNonClass1A : With other_b
                                 .Desc = EXB_2020_21.P11DOtherNonClass1ADesc.other
@@ -333,7 +335,6 @@ Public Class P11Return
                         ' TravAndSub, and rows of any other category add nothing.
                         Select Case ExpPaidType.GalrivioBenefitCategory
                             Case CStr(1) 'only write the total travelling section 
-                                ExpPaid = Nothing
                                 Continue For
                             Case CStr(16)
                                 .TravAndSub = New EXB_2020_21.P11DExpPaidTravAndSub
