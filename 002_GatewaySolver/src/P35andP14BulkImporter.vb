@@ -180,8 +180,9 @@ Public Class P35andP14BulkImporter
     ''' 1.5. It then makes sure an empty dataset exists before any import runs.
     ''' </summary>
     Private Sub P35andP14BulkImporter_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim g As Graphics = Me.CreateGraphics()
-        Me.Scale(g.DpiX / 96)
+        Using g As Graphics = Me.CreateGraphics()
+            Me.Scale(g.DpiX / 96)
+        End Using
 
         If m_P35P14Dataset Is Nothing Then
             m_P35P14Dataset = New P35P14Dataset
@@ -631,6 +632,7 @@ Public Class P35andP14BulkImporter
             Cursor = Cursors.WaitCursor
 
             m_CurrentP35CompanyID = P35Row.CompanyID
+            P35Row.SUBMISSION_STATUS = ""
             LogLine("Transmitting P35 EOY for: " & P35Row.EmployerName & " [" & P35Row.CompanyID & "]")
 
             AuthString = trans.sendMessage(XMLDoc)
@@ -772,6 +774,7 @@ Public Class P35andP14BulkImporter
             If My.Settings.UnattendedOperation = False Then
                 errformatter.ShowDialog()
             End If
+            errformatter.Dispose()
             errformatter = Nothing
         End If
 
@@ -856,7 +859,8 @@ Public Class P35andP14BulkImporter
 
     ''' <summary>
     ''' Shared start for both transmit buttons. It checks for a connection, then sends the selected
-    ''' P35 row. In transmit-all mode only this first row is sent here, and later rows are sent from
+    ''' P35 row, or the first table row in transmit-all mode. In that mode only this first row is
+    ''' sent here, and later rows are sent from
     ''' the timer tick through TransmitNextP35Row. Exiting inside Try still runs Finally, so the
     ''' cursor is restored.
     ''' </summary>
@@ -873,7 +877,12 @@ Public Class P35andP14BulkImporter
 
             Dim SelectedP35Row As P35P14Dataset.P35Row
 
-            SelectedP35Row = GetSelectedP35DataRowFromP35Grid(dgvP35)
+            If m_TransmitAllRows Then
+                m_CurrentP35RowCounter = 0
+                SelectedP35Row = DirectCast(m_P35P14Dataset.P35.Rows(0), P35P14Dataset.P35Row)
+            Else
+                SelectedP35Row = GetSelectedP35DataRowFromP35Grid(dgvP35)
+            End If
             TransmitP35(SelectedP35Row)
 
 
@@ -909,8 +918,15 @@ Public Class P35andP14BulkImporter
         If m_CurrentP35RowCounter < m_P35P14Dataset.P35.Rows.Count Then
             ' Rows are taken in the table's stored order, not in the order shown in the grid.
             Dim nextRow As P35P14Dataset.P35Row = DirectCast(m_P35P14Dataset.P35.Rows(CInt(m_CurrentP35RowCounter)), P35P14Dataset.P35Row)
-            TransmitP35(nextRow)
+            Try
+                TransmitP35(nextRow)
+            Catch ex As Exception
+                timer_Poll.Enabled = False
+                LogLine("ERROR: An error occurred during the preparation or transmission of the next P35 Return. Stopping all activity. The error is: " & ex.Message)
+                Globals.ReportException(ex)
+            End Try
         Else
+            timer_Poll.Enabled = False
             ESSMessage(DialogType.OkOnly, "Batch transmission and polling completed", "Your P35s and P14s have been submitted. Please check the grid and the logs for any errors and resubmit as necessary", DialogImage.Success, "", "")
         End If
     End Sub
