@@ -21,7 +21,7 @@ Public Class P45P46BulkImporter
     Private m_PAYE_MOV_Dataset As New PAYE_MOV_Dataset
     ''' <summary>
     ''' Selects the polling mode. True means batch mode, where PollRow moves on to the next Employer
-    ''' row by index after each outcome. False means only the employer selected in dgvCompany is
+    ''' row by index after each outcome. False means only the employer most recently transmitted is
     ''' polled, and polling stops after its first outcome.
     ''' </summary>
     Private m_TransmitAllRows As Boolean = False
@@ -32,8 +32,8 @@ Public Class P45P46BulkImporter
     ''' </summary>
     Private m_PollAttemptsLeft As Long = My.Settings.MaxPollTimes
     ''' <summary>
-    ''' CompanyID of the employer most recently transmitted. PollRow uses it to find the dgvCompany
-    ''' row whose status cell should show a success.
+    ''' CompanyID of the employer most recently transmitted. The tick handler uses it in single mode
+    ''' to find the employer to poll.
     ''' </summary>
     Private m_CurrentEmployer_ID As Int64 = 0
     ''' <summary>
@@ -154,6 +154,7 @@ Public Class P45P46BulkImporter
         'Adjust to DPI settings for this screen only, avoiding screen going off-screen
         Dim g As Graphics = Me.CreateGraphics
         Dim dpiX As Single = g.DpiX
+        g.Dispose()
         Me.Scale(dpiX / 96)
         ' The period end text is later copied into every generated return by GenerateReturnXML, so
         ' whatever the user changes it to is what gets submitted.
@@ -192,8 +193,8 @@ Public Class P45P46BulkImporter
     End Function
 
     ''' <summary>
-    ''' Reads the rest of a P45 part 1 file from a parser that ImportCSV has already moved past the
-    ''' first line. EmployeeOrEmployer picks whether each record becomes an Employer row or a
+    ''' Reads a P45 part 1 file from a parser that ImportCSV has opened at its first line, which is
+    ''' stripped when StripFirstLine is set. EmployeeOrEmployer picks whether each record becomes an Employer row or a
     ''' P45Part1 row. Errors are reported in a dialog rather than rethrown, so ImportCSV carries on
     ''' with its next step.
     ''' </summary>
@@ -213,8 +214,8 @@ Public Class P45P46BulkImporter
 
             While Not parser.EndOfData
 
-                ' When StripFirstLine is set, exactly one more line is discarded before the first
-                ' record, on top of the line ImportCSV has already read.
+                ' When StripFirstLine is set, the first line of the file is discarded before the
+                ' first record.
                 If My.Settings.StripFirstLine = True Then
                     If Not FirstLineStripped Then
                         FirstLineStripped = True
@@ -605,9 +606,8 @@ Public Class P45P46BulkImporter
                 parser.SetDelimiters(New String() {strDelimiter})
                 While Not parser.EndOfData
 
-                    ' Consumes the first line of the file before any importer runs, so the
-                    ' importers only ever see the lines after it.
-                    Dim FileColumnHeaders As String() = parser.ReadFields
+                    ' The first line of the file is left for the importers, which strip it when
+                    ' StripFirstLine is set.
 
                     'Determine from the file name whether this is a P45(part1,part3) or P46 file
 
@@ -806,16 +806,16 @@ Public Class P45P46BulkImporter
     Private Sub btnTransmitAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnTransmitAll.Click
         m_TransmitAllRows = True
         ' Batch mode: the row counter restarts at index 0 and is advanced by
-        ' TransmitNextPAYE_MOVRow after each polled outcome, while the first transmission itself
-        ' is the employer selected in the grid.
+        ' TransmitNextPAYE_MOVRow after each polled outcome, and go sends the employer at index 0
+        ' first.
         m_CurrentEmployerRowCounter = 0
         go()
     End Sub
 
     ''' <summary>
     ''' Shared entry for both transmit buttons. It checks for a connection, then sends the selected
-    ''' employer. Any exception, including one from building the XML, stops the poll timer and is
-    ''' reported.
+    ''' employer, or in batch mode the employer at the batch index. Any exception, including one from
+    ''' building the XML, stops the poll timer and is reported.
     ''' </summary>
     Private Sub go()
         Try
@@ -831,7 +831,12 @@ Public Class P45P46BulkImporter
             End If
 
 
-            Dim employerrow As PAYE_MOV_Dataset.EmployerRow = GetSelectedEmployerDataRowFromEmployerGrid(dgvCompany)
+            Dim employerrow As PAYE_MOV_Dataset.EmployerRow
+            If m_TransmitAllRows Then
+                employerrow = m_PAYE_MOV_Dataset.Employer.Item(m_CurrentEmployerRowCounter)
+            Else
+                employerrow = GetSelectedEmployerDataRowFromEmployerGrid(dgvCompany)
+            End If
 
             TransmitPAYE_MOV(employerrow)
 
@@ -916,12 +921,14 @@ Public Class P45P46BulkImporter
             End If
 
             ' Empty when the gateway reported an error, in which case that routine has already set
-            ' the status to the HMRC error text. The status line below then overwrites it with the
-            ' transmitted time, and the tick handler's batch error scan sees that time instead.
+            ' the status to the HMRC error text. The status line below is then skipped, so the
+            ' tick handler's batch error scan sees that error.
             EmployerRow.CORRELATION_ID = ReadResponseCorrelationID(Returnresponse, EmployerRow)
             ' The timer is enabled whatever the correlation ID turned out to be; PollRow deals
             ' with an empty one through the error path.
-            EmployerRow.SUBMISSION_STATUS = "Transmitted to Gateway at " & Now()
+            If EmployerRow.CORRELATION_ID <> "" Then
+                EmployerRow.SUBMISSION_STATUS = "Transmitted to Gateway at " & Now()
+            End If
             'Poll for the response
             timer_Poll.Enabled = True
 
@@ -1051,7 +1058,7 @@ Public Class P45P46BulkImporter
                 LogThis("ERROR DETAIL" & iErrorCounter & ": " & ErrNode("Text").InnerText & ", Location: " & ErrNode("Location").InnerText & ", Type: " & ErrNode("Type").InnerText & vbCrLf)
                 RetVal &= "ERROR DETAIL" & iErrorCounter & ": " & ErrNode("Text").InnerText & ", Location: " & ErrNode("Location").InnerText & ", Type: " & ErrNode("Type").InnerText & vbCrLf
 
-                ErrorsFromHMRC.AddLine(ErrNode.SelectSingleNode("Text").InnerXml & "  HMRC error code: " & ErrNode.SelectSingleNode("//Number").InnerText)
+                ErrorsFromHMRC.AddLine(ErrNode.SelectSingleNode("Text").InnerXml & "  HMRC error code: " & ErrNode.SelectSingleNode("Number").InnerText)
 
             Next
 
@@ -1061,6 +1068,7 @@ Public Class P45P46BulkImporter
                 ErrorsFromHMRC.ShowDialog()
             End If
 
+            ErrorsFromHMRC.Dispose()
             ErrorsFromHMRC = Nothing
 
         End If
@@ -1179,12 +1187,12 @@ Public Class P45P46BulkImporter
                 End Using
             End If
 
-            ' The grid row is found by m_CurrentEmployer_ID, not by the row passed in. If the grid
+            ' The grid row is found by the CompanyID of the row passed in. If the grid
             ' is sorted or filtered, this still finds the right company as long as the row is
             ' displayed.
             For i As Integer = 0 To dgvCompany.Rows.Count - 1
 
-                If dgvCompany.Rows(i).Cells("CompanyID").Value = m_CurrentEmployer_ID Then
+                If dgvCompany.Rows(i).Cells("CompanyID").Value = currentEmployerRow.CompanyID Then
                     dgvCompany.Rows(i).Cells("SUBMISSION_STATUS").Value = "SUCCESS: " & success
                     FilingResultAppearance.ApplyAcceptedImport(dgvCompany.Rows(i))
                     Exit For
@@ -1264,11 +1272,20 @@ Public Class P45P46BulkImporter
         Dim bErrorOccured As String = ""
         Dim ctrErrors As Integer = 0
 
-        ' In single mode the employer currently selected in the grid is polled on every tick, so
-        ' changing the selection while polling changes which correlation ID is checked.
+        ' In single mode the employer most recently transmitted is polled on every tick, whatever
+        ' row is selected in the grid.
         If m_TransmitAllRows = False Then
 
-            CurrentEmployerRow = GetSelectedEmployerDataRowFromEmployerGrid(dgvCompany)
+            For Each RowEmployer As PAYE_MOV_Dataset.EmployerRow In m_PAYE_MOV_Dataset.Employer.Rows
+                If RowEmployer.CompanyID = m_CurrentEmployer_ID Then
+                    CurrentEmployerRow = RowEmployer
+                    Exit For
+                End If
+            Next
+            If CurrentEmployerRow Is Nothing Then
+                timer_Poll.Stop()
+                Return
+            End If
 
             Dim CorrelationID As String = CurrentEmployerRow.CORRELATION_ID
 
@@ -1366,8 +1383,8 @@ Public Class P45P46BulkImporter
 
         End If
 
-        ' Reached only when attempts remain. CurrentEmployerRow comes from the grid selection in
-        ' single mode and from the batch index otherwise.
+        ' Reached only when attempts remain. CurrentEmployerRow is the most recently transmitted
+        ' employer in single mode and comes from the batch index otherwise.
         PollRow(CurrentEmployerRow)
 
     End Sub
@@ -1375,8 +1392,9 @@ Public Class P45P46BulkImporter
 
     ''' <summary>
     ''' Sends every employer in table order after a confirmation. Each TransmitPAYE_MOV call resets
-    ''' the poll budget, updates m_CurrentEmployer_ID and enables the timer, so after the loop these
-    ''' hold the last employer's values and the batch flag is left True.
+    ''' the poll budget, updates m_CurrentEmployer_ID and enables the timer, which is disabled again
+    ''' straight after, so after the loop these hold the last employer's values, the batch flag is
+    ''' left True and no polling runs.
     ''' </summary>
     Private Sub btnSendAllMessages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendAllMessages.Click
 
@@ -1388,13 +1406,14 @@ Public Class P45P46BulkImporter
             For Each RowEmployer As PAYE_MOV_Dataset.EmployerRow In m_PAYE_MOV_Dataset.Employer.Rows
                 m_TransmitAllRows = True
                 TransmitPAYE_MOV(RowEmployer)
+                timer_Poll.Enabled = False
             Next
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Polls, once each, the employers whose grid status contains ERROR or SUCCESS, matching grid
+    ''' Polls, once each, the employers whose grid status contains neither ERROR nor SUCCESS, matching grid
     ''' rows to data rows by correlation ID. The single-mode flag makes each PollRow stop or disable
     ''' the timer instead of starting the next transmission.
     ''' </summary>
@@ -1412,13 +1431,13 @@ Public Class P45P46BulkImporter
                 ' Rows never transmitted have a null correlation ID and are skipped before the
                 ' comparison.
                 If Not IsDBNull(thisRow.Cells("CORRELATION_ID").Value) Then
-                    If thisRow.Cells("CORRELATION_ID").Value = RowEmployer.CORRELATION_ID Then
+                    If Not IsDBNull(RowEmployer("CORRELATION_ID")) AndAlso thisRow.Cells("CORRELATION_ID").Value = RowEmployer.CORRELATION_ID Then
                         LogLineToScreenAndFile("Manually checking for a response from the Gateway for " & RowEmployer.EmployerName)
 
                         ' The status is replaced by the polled time before PollRow runs, and
                         ' PollRow may then overwrite it with a success or error result. Each call
                         ' also spends one attempt from the shared poll budget.
-                        If thisRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("ERROR") Or thisRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("SUCCESS") Then
+                        If Not (thisRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("ERROR") Or thisRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("SUCCESS")) Then
                             thisRow.Cells("SUBMISSION_STATUS").Value = "Last polled at " & Now()
                             PollRow(RowEmployer)
                         End If
