@@ -162,10 +162,11 @@ Public Class PAYE_EOY2012Return
         ' constructor, and the employer name read here comes from that object.
         LogThis("Creating the P35 part for " & Me.P35.EmployerDetails.EmployerName)
         ' Add the P35 envelope part for the employer's end of year return information.
+        Me.EndOfYearReturn = New PAYE_EOY2012_Message.IRenvelopeEndOfYearReturn()
         Me.EndOfYearReturn.P35 = Me.P35
-        ' EndOfYearReturn is not recreated in this method. A second ToXml call without
-        ' ReinitialisePrivateMembers hands the same P14s to it again, while P14Count still equals
-        ' the list size.
+        ' EndOfYearReturn is recreated in this method. A second ToXml call without
+        ' ReinitialisePrivateMembers hands each P14 to it only once, so P14Count equals the list
+        ' size.
         For Each P14 As PAYE_EOY2012_Message.P14 In Me.P14Employees
             LogThis("Creating the P14 part for " & P14.Name.Fore(0) & " " & P14.Name.Sur & " NINO: " & P14.NINO)
             Me.EndOfYearReturn.AddP14(P14)
