@@ -129,6 +129,7 @@ Public Class PAYE_MOVReturn
     ''' </summary>
     Public Function ToXml() As String
         InitHeaderInfo()
+        InYearMovements = New PAYE_MOV_2009_Message.IRenvelopeInYearMovements
         Dim P45P1 As PAYE_MOV_2009_Message.P45Part1
         For Each P45P1 In P45Part1s
             ' The log line reads Name.Fore(0) and Name.Sur, which every Add method sets before
