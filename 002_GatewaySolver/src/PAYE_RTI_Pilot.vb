@@ -827,7 +827,7 @@ CleanUp:
             Select Case MessageType
                 ' Both groups of message types look for the same receipt path. A type listed in
                 ' neither group leaves oNode Nothing, so the result is empty.
-                Case Globals.MessageType.HMRC_PAYE_RTI_EPS, Globals.MessageType.HMRC_PAYE_RTI_FPS
+                Case Globals.MessageType.HMRC_PAYE_RTI_EPS, Globals.MessageType.HMRC_PAYE_RTI_FPS, Globals.MessageType.HMRC_PAYE_RTI_EAS
                     oNode = oResponse.SelectSingleNode("//Body/SuccessResponse/IRmarkReceipt/Message")
                 Case Globals.MessageType.HMRC_PAYE_TSCoC_1_0, Globals.MessageType.HMRC_PAYE_RTI_NVR, Globals.MessageType.HMRC_PAYE_EPSCoC_2015_16
                     oNode = oResponse.SelectSingleNode("//Body/SuccessResponse/IRmarkReceipt/Message")
