@@ -127,12 +127,17 @@ Namespace HMRC.RTI.v2_1
         Private aSPPRecoveredField As Decimal
         Private aSPPRecoveredFieldSpecified As Boolean
         Private nICCompensationOnSMPField As Decimal
+        Private nICCompensationOnSMPFieldSpecified As Boolean
         Private nICCompensationOnOSPPField As Decimal
+        Private nICCompensationOnOSPPFieldSpecified As Boolean
         Private nICCompensationOnSAPField As Decimal
+        Private nICCompensationOnSAPFieldSpecified As Boolean
         Private nICCompensationOnASPPField As Decimal
+        Private nICCompensationOnASPPFieldSpecified As Boolean
         Private cISDeductionsSufferedField As Decimal
         Private cISDeductionsSufferedFieldSpecified As Boolean
         Private nICsHolidayField As Decimal
+        Private nICsHolidayFieldSpecified As Boolean
 
         Public Property SSPRecovered() As Decimal
             Get
@@ -238,12 +243,32 @@ Namespace HMRC.RTI.v2_1
             End Set
         End Property
 
+        <Global.System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public Property NICCompensationOnSMPSpecified() As Boolean
+            Get
+                Return Me.nICCompensationOnSMPFieldSpecified
+            End Get
+            Set(ByVal value As Boolean)
+                Me.nICCompensationOnSMPFieldSpecified = value
+            End Set
+        End Property
+
         Public Property NICCompensationOnOSPP() As Decimal
             Get
                 Return Me.nICCompensationOnOSPPField
             End Get
             Set(ByVal value As Decimal)
                 Me.nICCompensationOnOSPPField = value
+            End Set
+        End Property
+
+        <Global.System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public Property NICCompensationOnOSPPSpecified() As Boolean
+            Get
+                Return Me.nICCompensationOnOSPPFieldSpecified
+            End Get
+            Set(ByVal value As Boolean)
+                Me.nICCompensationOnOSPPFieldSpecified = value
             End Set
         End Property
 
@@ -256,12 +281,32 @@ Namespace HMRC.RTI.v2_1
             End Set
         End Property
 
+        <Global.System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public Property NICCompensationOnSAPSpecified() As Boolean
+            Get
+                Return Me.nICCompensationOnSAPFieldSpecified
+            End Get
+            Set(ByVal value As Boolean)
+                Me.nICCompensationOnSAPFieldSpecified = value
+            End Set
+        End Property
+
         Public Property NICCompensationOnASPP() As Decimal
             Get
                 Return Me.nICCompensationOnASPPField
             End Get
             Set(ByVal value As Decimal)
                 Me.nICCompensationOnASPPField = value
+            End Set
+        End Property
+
+        <Global.System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public Property NICCompensationOnASPPSpecified() As Boolean
+            Get
+                Return Me.nICCompensationOnASPPFieldSpecified
+            End Get
+            Set(ByVal value As Boolean)
+                Me.nICCompensationOnASPPFieldSpecified = value
             End Set
         End Property
 
@@ -290,6 +335,16 @@ Namespace HMRC.RTI.v2_1
             End Get
             Set(ByVal value As Decimal)
                 Me.nICsHolidayField = value
+            End Set
+        End Property
+
+        <Global.System.Xml.Serialization.XmlIgnoreAttribute()> _
+        Public Property NICsHolidaySpecified() As Boolean
+            Get
+                Return Me.nICsHolidayFieldSpecified
+            End Get
+            Set(ByVal value As Boolean)
+                Me.nICsHolidayFieldSpecified = value
             End Set
         End Property
     End Class

@@ -103,22 +103,22 @@ Public Class EmployerPaymentSummary_12_13
 
                             If Me.PaymentForPeriod.NICCompensationOnSMP <> 0 Then
                                 .NICCompensationOnSMP = Me.PaymentForPeriod.NICCompensationOnSMP
-                                .NICCompensationOnSMP = -1  ' Dummy setting
+                                .NICCompensationOnSMPSpecified = True
                             End If
 
                             If Me.PaymentForPeriod.NICCompensationOnOSPP <> 0 Then
                                 .NICCompensationOnOSPP = Me.PaymentForPeriod.NICCompensationOnOSPP
-                                .NICCompensationOnOSPP = -1  ' Dummy setting
+                                .NICCompensationOnOSPPSpecified = True
                             End If
 
                             If Me.PaymentForPeriod.NICCompensationOnSAP <> 0 Then
                                 .NICCompensationOnSAP = Me.PaymentForPeriod.NICCompensationOnSAP
-                                .NICCompensationOnSAP = -1  ' Dummy setting
+                                .NICCompensationOnSAPSpecified = True
                             End If
 
                             If Me.PaymentForPeriod.NICCompensationOnASPP <> 0 Then
                                 .NICCompensationOnASPP = Me.PaymentForPeriod.NICCompensationOnASPP
-                                .NICCompensationOnASPP = -1  ' Dummy setting
+                                .NICCompensationOnASPPSpecified = True
                             End If
 
                             ' CISDeductionsSuffered follows the same non-zero rule and Specified
@@ -131,7 +131,7 @@ Public Class EmployerPaymentSummary_12_13
 
                             If Me.PaymentForPeriod.NICsHoliday <> 0 Then
                                 .NICsHoliday = Me.PaymentForPeriod.NICsHoliday
-                                .NICsHoliday = -1 ' Dummy setting
+                                .NICsHolidaySpecified = True
                             End If
 
                             ' The period figures are attached whenever PaymentForPeriod exists,
