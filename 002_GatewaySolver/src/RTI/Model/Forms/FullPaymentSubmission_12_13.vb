@@ -196,6 +196,7 @@ Namespace RTI.Model.Forms
                                             .Starter.StudentLoanSpecified = True
                                         End If
                                         If EmploymentIn.Starter.Seconded IsNot Nothing Then
+                                            .Starter.Seconded = New RTIFullPaymentSubmissionEmployeeEmploymentStarterSeconded
                                             If EmploymentIn.Starter.Seconded.EEACommCit = True Then
                                                 .Starter.Seconded.EEACommCit = RTI_YesType.yes
                                                 .Starter.Seconded.EEACommCitSpecified = True
@@ -221,6 +222,7 @@ Namespace RTI.Model.Forms
 
                                         End If
                                         If EmploymentIn.Starter.OccPension IsNot Nothing Then
+                                            .Starter.OccPension = New RTIFullPaymentSubmissionEmployeeEmploymentStarterOccPension
                                             ' A pension amount of zero or less leaves the block
                                             ' empty, and the bereaved flag is considered only when
                                             ' the amount is positive.
@@ -482,75 +484,6 @@ Namespace RTI.Model.Forms
 
 
                                     End If
-                                    ' The values come from the submission-level fields on Me, not
-                                    ' from the employment, and are written onto the FPS itself
-                                    ' rather than onto this employment.
-                                    If Not Me.FinalSubmission Is Nothing Then
-                                        FPS.FinalSubmission = New RTIFullPaymentSubmissionFinalSubmission
-
-                                        ' Both final-submission flags use the yes-only type, so
-                                        ' False is expressed by leaving the element out.
-                                        If Me.FinalSubmission.BecauseSchemeCeased Then
-                                            FPS.FinalSubmission.BecauseSchemeCeased = RTI_YesType.yes
-                                            FPS.FinalSubmission.BecauseSchemeCeasedSpecified = True
-                                        End If
-                                        If Me.FinalSubmission.ForYear Then
-                                            FPS.FinalSubmission.ForYear = RTI_YesType.yes
-                                            FPS.FinalSubmission.ForYearSpecified = True
-                                        End If
-                                        ' The employer contracted-out number is written only when
-                                        ' it is non-empty.
-                                        If Me.FinalSubmission.ECON <> "" Then
-                                            FPS.FinalSubmission.ECON = Me.FinalSubmission.ECON
-
-
-                                        End If
-                                        ' QuestionsAndDeclarations is created whenever
-                                        ' FinalSubmission is; its answers use RTI_YesNoType, so
-                                        ' every question is written with an explicit yes or no and
-                                        ' none is ever omitted.
-                                        FPS.QuestionsAndDeclarations = New RTIFullPaymentSubmissionQuestionsAndDeclarations
-
-                                        ' For example, FreeOfTaxPaymentsMadeToEmployee set to
-                                        ' False is sent as no rather than left out.
-                                        If Me.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = True Then
-                                            FPS.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = RTI_YesNoType.no
-                                        End If
-                                        If Me.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = True Then
-                                            FPS.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = RTI_YesNoType.no
-                                        End If
-                                        If Me.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = True Then
-                                            FPS.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = RTI_YesNoType.no
-                                        End If
-                                        If Me.QuestionsAndDeclarations.PayToSomeoneElse = True Then
-                                            FPS.QuestionsAndDeclarations.PayToSomeoneElse = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.PayToSomeoneElse = RTI_YesNoType.no
-                                        End If
-
-                                        ' P11DFormsDue follows the same mapping: True becomes yes,
-                                        ' anything else becomes no.
-                                        If Me.QuestionsAndDeclarations.P11DFormsDue = True Then
-                                            FPS.QuestionsAndDeclarations.P11DFormsDue = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.P11DFormsDue = RTI_YesNoType.no
-
-                                        End If
-                                        ' ServiceCompany, the last question, follows the same
-                                        ' mapping as the others above.
-                                        If Me.QuestionsAndDeclarations.ServiceCompany = True Then
-                                            FPS.QuestionsAndDeclarations.ServiceCompany = RTI_YesNoType.yes
-                                        Else
-                                            FPS.QuestionsAndDeclarations.ServiceCompany = RTI_YesNoType.no
-                                        End If
-
-                                    End If
                                 End With
                                 ' The employment is appended only after it is fully built, so
                                 ' Employment elements keep the order of the input list.
@@ -563,6 +496,76 @@ Namespace RTI.Model.Forms
 
 
                     Next
+
+                    ' The values come from the submission-level fields on Me, not
+                    ' from the employment, and are written onto the FPS itself
+                    ' rather than onto any employment.
+                    If Not Me.FinalSubmission Is Nothing Then
+                        FPS.FinalSubmission = New RTIFullPaymentSubmissionFinalSubmission
+
+                        ' Both final-submission flags use the yes-only type, so
+                        ' False is expressed by leaving the element out.
+                        If Me.FinalSubmission.BecauseSchemeCeased Then
+                            FPS.FinalSubmission.BecauseSchemeCeased = RTI_YesType.yes
+                            FPS.FinalSubmission.BecauseSchemeCeasedSpecified = True
+                        End If
+                        If Me.FinalSubmission.ForYear Then
+                            FPS.FinalSubmission.ForYear = RTI_YesType.yes
+                            FPS.FinalSubmission.ForYearSpecified = True
+                        End If
+                        ' The employer contracted-out number is written only when
+                        ' it is non-empty.
+                        If Me.FinalSubmission.ECON <> "" Then
+                            FPS.FinalSubmission.ECON = Me.FinalSubmission.ECON
+
+
+                        End If
+                        ' QuestionsAndDeclarations is created whenever
+                        ' FinalSubmission is; its answers use RTI_YesNoType, so
+                        ' every question is written with an explicit yes or no and
+                        ' none is ever omitted.
+                        FPS.QuestionsAndDeclarations = New RTIFullPaymentSubmissionQuestionsAndDeclarations
+
+                        ' For example, FreeOfTaxPaymentsMadeToEmployee set to
+                        ' False is sent as no rather than left out.
+                        If Me.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = True Then
+                            FPS.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.FreeOfTaxPaymentsMadeToEmployee = RTI_YesNoType.no
+                        End If
+                        If Me.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = True Then
+                            FPS.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.ExpensesVouchersOrBenefitsFromOthers = RTI_YesNoType.no
+                        End If
+                        If Me.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = True Then
+                            FPS.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.PersonEmployedOutsideUKWorkedFor30DaysOrMore = RTI_YesNoType.no
+                        End If
+                        If Me.QuestionsAndDeclarations.PayToSomeoneElse = True Then
+                            FPS.QuestionsAndDeclarations.PayToSomeoneElse = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.PayToSomeoneElse = RTI_YesNoType.no
+                        End If
+
+                        ' P11DFormsDue follows the same mapping: True becomes yes,
+                        ' anything else becomes no.
+                        If Me.QuestionsAndDeclarations.P11DFormsDue = True Then
+                            FPS.QuestionsAndDeclarations.P11DFormsDue = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.P11DFormsDue = RTI_YesNoType.no
+
+                        End If
+                        ' ServiceCompany, the last question, follows the same
+                        ' mapping as the others above.
+                        If Me.QuestionsAndDeclarations.ServiceCompany = True Then
+                            FPS.QuestionsAndDeclarations.ServiceCompany = RTI_YesNoType.yes
+                        Else
+                            FPS.QuestionsAndDeclarations.ServiceCompany = RTI_YesNoType.no
+                        End If
+
+                    End If
 
                 End With
                 ' Set only after the loop, the completed FPS becomes the Item of the RTI body
