@@ -100,11 +100,11 @@ Public Class Starter
     End Property
 
     Public Function IsStarterValid() As String
-        ' Not binds tighter than And, so this test is true only when there is no start date and
+        ' This test is true only when a start date is set and
         ' StartDec compares equal to an empty string; the Visual Basic = operator treats Nothing
-        ' as equal to an empty string, so both count as empty. When a start date is set, this
+        ' as equal to an empty string, so both count as empty. When no start date is set, this
         ' branch is false whatever StartDec holds.
-        If Not StartDate.HasValue And StartDec = "" Then
+        If StartDate.HasValue And StartDec = "" Then
             Return "A starting declaration must be provided if a start date is set."
         ElseIf Seconded IsNot Nothing AndAlso (Seconded.StayOver6Months And Seconded.StayLessThan6Months) Then
             Return "Starter cannot indicate an intention to live in the UK for simultaneously more than and less than 6 months. Choose just one please."
