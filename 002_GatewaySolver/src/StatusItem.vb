@@ -35,9 +35,9 @@ Public Class StatusItem
         End Get
         Set(ByVal Value As CurrentStatus)
             ' Every assignment re-lays out the owning label, even when the value is unchanged.
-            ' Control must not be Nothing here.
+            ' Layout is skipped while the item has no Control.
             _status = Value
-            Control.CalculateLayout()
+            If Control IsNot Nothing Then Control.CalculateLayout()
         End Set
     End Property
 
@@ -48,7 +48,7 @@ Public Class StatusItem
         End Get
         Set(ByVal Value As String)
             _text = Value
-            Control.CalculateLayout()
+            If Control IsNot Nothing Then Control.CalculateLayout()
         End Set
     End Property
 
