@@ -165,10 +165,12 @@
         Dim p As Short = Me.Pad
         Try
             For Each item As StatusItem In Me.Items
-                Dim g As Graphics = Me.CreateGraphics
-                Dim bounds As Size = _
-                    New Size(g.MeasureString(item.Text, New Font(Me.Font, FontStyle.Bold)).Width, _
-                    g.MeasureString(item.Text, New Font(Me.Font, FontStyle.Bold)).Height)
+                Dim bounds As Size
+                Using g As Graphics = Me.CreateGraphics, boldFont As New Font(Me.Font, FontStyle.Bold)
+                    bounds = _
+                        New Size(g.MeasureString(item.Text, boldFont).Width, _
+                        g.MeasureString(item.Text, boldFont).Height)
+                End Using
                 ' An image taller than the text sets the row height, so the image stays inside the
                 ' row.
                 If Me.ImageSize.Height > bounds.Height Then
@@ -208,7 +210,9 @@
 
             Dim bounds As Rectangle = s.Bounds
             If Me.highlightedItem Is s Then
-                e.Graphics.DrawRectangle(New Pen(redBrush), bounds)
+                Using framePen As New Pen(redBrush)
+                    e.Graphics.DrawRectangle(framePen, bounds)
+                End Using
             End If
             Dim ScreenImage As Image = Nothing
             ' Horizontal offset of the text inside the row. It stays 0 for NotStarted items, which
@@ -239,7 +243,9 @@
                     ' With no image, a square inset by Pad on each side is drawn, so a 12x12 image
                     ' area gives a 6x6 box.
                     Dim sb As Rectangle = New Rectangle(ImageBounds.Left + Pad, ImageBounds.Top + Pad, ImageBounds.Width - (Pad * 2), ImageBounds.Height - (Pad * 2))
-                    e.Graphics.DrawRectangle(New Pen(Me.SquareColor, 1), sb)
+                    Using squarePen As New Pen(Me.SquareColor, 1)
+                        e.Graphics.DrawRectangle(squarePen, sb)
+                    End Using
                 End If
                 ' Only a complete item without a CompleteImage gets the drawn shapes, laid over
                 ' the box drawn above.
@@ -252,12 +258,14 @@
                          New Point(ImageBounds.Left + 2, ImageBounds.Top + 2), _
                          New Point(ImageBounds.Right - 2, ImageBounds.Bottom), _
                          New Point(ImageBounds.Right - 3, ImageBounds.Bottom)}
-                    e.Graphics.FillPolygon(New SolidBrush(Me.TickColor), points)
-                    Dim points1 As Point() = New Point() _
-                        {New Point(ImageBounds.Left + 1, ImageBounds.Bottom), _
-                         New Point(ImageBounds.Right - 2, ImageBounds.Top - 1), _
-                         New Point(ImageBounds.Right + 1, ImageBounds.Top - 1)}
-                    e.Graphics.FillPolygon(New SolidBrush(Me.TickColor), points1)
+                    Using tickBrush As New SolidBrush(Me.TickColor)
+                        e.Graphics.FillPolygon(tickBrush, points)
+                        Dim points1 As Point() = New Point() _
+                            {New Point(ImageBounds.Left + 1, ImageBounds.Bottom), _
+                             New Point(ImageBounds.Right - 2, ImageBounds.Top - 1), _
+                             New Point(ImageBounds.Right + 1, ImageBounds.Top - 1)}
+                        e.Graphics.FillPolygon(tickBrush, points1)
+                    End Using
                 End If
 
             End If
@@ -270,13 +278,18 @@
             ' Only the running item is bold, the style that CalculateLayout sized every row for,
             ' and it gets trailing dots.
             If s.Status = StatusItem.CurrentStatus.Running Then
-                e.Graphics.DrawString(s.Text & " ...", New Font(Me.Font, FontStyle.Bold), New SolidBrush(Me.ForeColor), textBounds)
+                Using textFont As New Font(Me.Font, FontStyle.Bold), textBrush As New SolidBrush(Me.ForeColor)
+                    e.Graphics.DrawString(s.Text & " ...", textFont, textBrush, textBounds)
+                End Using
             Else
 
-                e.Graphics.DrawString(s.Text, New Font(Me.Font, FontStyle.Regular), New SolidBrush(Me.ForeColor), textBounds)
+                Using textFont As New Font(Me.Font, FontStyle.Regular), textBrush As New SolidBrush(Me.ForeColor)
+                    e.Graphics.DrawString(s.Text, textFont, textBrush, textBounds)
+                End Using
             End If
 
         Next
+        If Not redBrush Is Nothing Then redBrush.Dispose()
 
     End Sub
 
