@@ -25,7 +25,7 @@ Public Class VAT100Item
     End Sub
 
     Private Sub Panel1_Resize(sender As Object, e As EventArgs) Handles Panel1.Resize
-        Invalidate()                                       'added this to keep border from painting offscreen...
+        Panel1.Invalidate()                                'added this to keep border from painting offscreen...
     End Sub
 
     ''' <summary>
