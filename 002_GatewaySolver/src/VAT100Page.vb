@@ -38,22 +38,28 @@ Public Class VAT100Page
                                                     VaT100Item8.ValueChanged, _
                                                     VaT100Item9.ValueChanged
         If AutomaticValueCalculation = True Then
-            ' The pound sign is stripped before CDbl, which throws on non-numeric text such as an
-            ' empty box; "£100" and "£20" give 120.
-            VaT100Item3.BoxValue = CDbl(VaT100Item1.BoxValue.Replace("£", "")) + _
-                                                CDbl(VaT100Item2.BoxValue.Replace("£", ""))
+            ' The pound sign is stripped and an empty or unset box counts as zero; CDbl still throws on other
+            ' non-numeric text; "£100" and "£20" give 120.
+            VaT100Item3.BoxValue = BoxAmount(VaT100Item1.BoxValue) + _
+                                                BoxAmount(VaT100Item2.BoxValue)
         End If
     End Sub
     Private Sub VaT100Item3Changed() Handles VaT100Item3.ValueChanged
         'Automatic Calculation, item 5 = 3-4
         If AutomaticValueCalculation = True Then
             ' With box 3 at "£120" and box 4 at "£30", box 5 becomes 90.
-            VaT100Item5.BoxValue = CDbl(VaT100Item3.BoxValue.Replace("£", "")) - _
-                                                CDbl(VaT100Item4.BoxValue.Replace("£", ""))
+            VaT100Item5.BoxValue = BoxAmount(VaT100Item3.BoxValue) - _
+                                                BoxAmount(VaT100Item4.BoxValue)
         End If
 
 
     End Sub
+
+    Private Function BoxAmount(text As String) As Double
+        Dim cleaned As String = If(text, "").Replace("£", "")
+        If cleaned.Trim() = "" Then Return 0
+        Return CDbl(cleaned)
+    End Function
 
     Public Function ValidateVAT100Page() As Boolean
 
