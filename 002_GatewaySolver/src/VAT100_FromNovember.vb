@@ -78,7 +78,7 @@ Public Class VAT100_FromNovember
             If Not VAT100Page.VATPeriod.IsEmpty Then
                 ' Periods are stored as year and month text, so any day in the third month of a
                 ' year becomes "yyyy-03". An empty picker gives "", which
-                ' ShowVATFormForSelectedCompanyRow treats as "leave the picker alone".
+                ' ShowVATFormForSelectedCompanyRow treats as "clear the picker".
                 .VATPeriod = Format(VAT100Page.VATPeriod.Value, "yyyy") & "-" & Format(VAT100Page.VATPeriod.Value, "MM")
             Else
                 .VATPeriod = ""
@@ -207,6 +207,7 @@ Public Class VAT100_FromNovember
     ''' already queued stay queued.
     ''' </summary>
     Sub ImportCSV(ByVal FileName As String)
+        Dim Reader As Microsoft.VisualBasic.FileIO.TextFieldParser = Nothing
         Try
             Me.Cursor = Cursors.WaitCursor
             LogThis("Reading VAT file")
@@ -215,7 +216,7 @@ Public Class VAT100_FromNovember
 
             ' TextFieldParser treats quoted fields as single values by default, so a quoted
             ' "£1,234" stays one field instead of splitting at its comma.
-            Dim Reader As New Microsoft.VisualBasic.FileIO.TextFieldParser(FileName)
+            Reader = New Microsoft.VisualBasic.FileIO.TextFieldParser(FileName)
             Reader.SetDelimiters(",")
             While (Reader.EndOfData <> True)
                 ' With StripFirstLine on, the first pass through the loop reads one row and throws
@@ -280,6 +281,7 @@ Public Class VAT100_FromNovember
             ' and typed-in returns, because nothing clears VAT100s between imports.
             LogLineToScreenAndFile("Subtotal of records imported so far...   Total VAT100 returns: " & VAT100s.Count)
             dgvCompany.ClearSelection()
+            If Reader IsNot Nothing Then Reader.Close()
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -341,8 +343,8 @@ Public Class VAT100_FromNovember
 
     ''' <summary>
     ''' Shows the selected grid row's return on VAT100Page. Both the selection and cell-click
-    ''' handlers call it. Blank period strings and a FinalReturn other than "Yes" leave those
-    ''' controls as they were, so values from the previously shown row can stay on screen.
+    ''' handlers call it. Blank period strings clear the matching pickers, and the final-return
+    ''' box is ticked only when FinalReturn is "Yes".
     ''' </summary>
     Private Sub ShowVATFormForSelectedCompanyRow()
         'get the company details as held in the VATDeclarationRequest class, which is held and bound to the grid
@@ -367,10 +369,10 @@ Public Class VAT100_FromNovember
                     .VaT100Item7.BoxValue = DeclarationToDisplay.Box7_NetPurchasesAndInputs
                     .VaT100Item8.BoxValue = DeclarationToDisplay.Box8_NetECSupplies
                     .VaT100Item9.BoxValue = DeclarationToDisplay.Box9_NetECAcquisitions
-                    If DeclarationToDisplay.VATPeriod <> "" Then .VATPeriod.Value = CDate(DeclarationToDisplay.VATPeriod)
-                    If DeclarationToDisplay.VATPeriodFrom <> "" Then .PeriodFrom.Value = CDate(DeclarationToDisplay.VATPeriodFrom)
-                    If DeclarationToDisplay.VATPeriodEnd <> "" Then .PeriodTo.Value = CDate(DeclarationToDisplay.VATPeriodEnd)
-                    If DeclarationToDisplay.FinalReturn = "Yes" Then .chkFinalReturn.Checked = True
+                    If DeclarationToDisplay.VATPeriod <> "" Then .VATPeriod.Value = CDate(DeclarationToDisplay.VATPeriod) Else .VATPeriod.Value = Nothing
+                    If DeclarationToDisplay.VATPeriodFrom <> "" Then .PeriodFrom.Value = CDate(DeclarationToDisplay.VATPeriodFrom) Else .PeriodFrom.Value = Nothing
+                    If DeclarationToDisplay.VATPeriodEnd <> "" Then .PeriodTo.Value = CDate(DeclarationToDisplay.VATPeriodEnd) Else .PeriodTo.Value = Nothing
+                    .chkFinalReturn.Checked = (DeclarationToDisplay.FinalReturn = "Yes")
                 End With
             Catch Ex As Exception
                 ' A failure such as CDate on text that is not a date stops the remaining
@@ -454,6 +456,8 @@ Public Class VAT100_FromNovember
         ' Batch mode: after this return resolves, PollRow moves on through TransmitNextVATRow
         ' instead of stopping.
         transmitAllRows = True
+        VATDeclarationRowCounter = 0
+        VATDeclarationRequest_BindingSource.Position = 0
         go()
     End Sub
     Private Sub btnTransmitSelectedReturn_Click(sender As Object, e As EventArgs) Handles btnTransmitSelectedReturn.Click
@@ -536,9 +540,9 @@ Public Class VAT100_FromNovember
                 DumpXMLToDisk(toSubmit, "VAT100_" & VAT100.CompanyName)
             End If
             ' Returns "" when the gateway reported an error. PollRow and btnPollSelected then
-            ' treat the return as never sent and do not poll it.
+            ' treat the return as never sent and do not poll it, and the ERROR status set there is kept.
             VAT100.Correlation_ID = ReadResponseCorrelationID(FromGateway, VAT100)
-            VAT100.Submission_Status = "Transmitted to Gateway at " & Now()
+            If VAT100.Correlation_ID <> "" Then VAT100.Submission_Status = "Transmitted to Gateway at " & Now()
             timer_Poll.Start()
         Catch ex As Exception
             ' Every exception from building, sending or reading the response arrives here under
@@ -627,18 +631,18 @@ Public Class VAT100_FromNovember
             NumberOfErrors += 1
             ReturnString = MyXMLDoc.SelectSingleNode("//GovTalkErrors/Error/Text").InnerText
         ElseIf MyXMLDoc.SelectSingleNode("//Body/ErrorResponse").ChildNodes.Count > 0 Then
-            Dim errorDialog As New ErrorsFromHMRC
+            Using errorDialog As New ErrorsFromHMRC
             For Each ErrorDetail As XmlNode In MyXMLDoc.SelectNodes("//Body/ErrorResponse/Error")
                 NumberOfErrors += 1
                 ' Each Error element must have Text, Location and Type children; if one is
                 ' missing, the indexer returns Nothing and reading InnerText throws.
                 LogThis("ERROR DETAIL" & CStr(NumberOfErrors) & ": " & ErrorDetail("Text").InnerText & ", Location: " & ErrorDetail("Location").InnerText & ", Type: " & ErrorDetail("Type").InnerText & vbCrLf)
                 ReturnString = ReturnString & "ERROR DETAIL " & NumberOfErrors & ": " & ErrorDetail("Text").InnerText & ", Location: " & ErrorDetail("Location").InnerText & ", Type: " & ErrorDetail("Type").InnerText & vbCrLf
-                errorDialog.AddLine(ErrorDetail.InnerText & "  HMRC error code: " & ErrorDetail.SelectSingleNode("//Number").InnerText)
+                errorDialog.AddLine(ErrorDetail.InnerText & "  HMRC error code: " & ErrorDetail.SelectSingleNode("Number").InnerText)
             Next
             ' The dialog is modal, which is why the caller stops the timer before reaching here.
             If My.Settings.UnattendedOperation = False Then errorDialog.ShowDialog()
-            errorDialog = Nothing
+            End Using
         End If
         LogThis(ReturnString)
         Return ReturnString
