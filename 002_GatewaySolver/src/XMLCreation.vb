@@ -448,7 +448,7 @@ Module XMLCreation
             If Not oAction.InnerText = "" Then Subcontractor.AppendChild(oAction)
             If Not oType.InnerText = "" Then Subcontractor.AppendChild(oType)
 
-            If Not TradingName Is Nothing OrElse TradingName.Trim = "" Or TradingName = "(Empty)" Then
+            If TradingName Is Nothing OrElse TradingName.Trim = "" OrElse TradingName = "(Empty)" Then
                 Dim Name As XmlNode = oXML.CreateElement("Name")
                 Dim Forename As XmlNode = oXML.CreateElement("Fore") : Forename.InnerText = Name_First
                 Dim Middlename As XmlNode = oXML.CreateElement("Fore") : Middlename.InnerText = Name_Middle
