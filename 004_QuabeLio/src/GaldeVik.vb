@@ -157,7 +157,7 @@ Public Module ESS_Generic
           IO.File.Delete(TempCfg)
           'Do We Have What we Need
           Dim ShowHelp As Boolean = False
-          If tmpContents.Split(";")(0) > My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor _
+          If New Version(tmpContents.Split(";")(0).Trim).CompareTo(My.Application.Info.Version) > 0 _
           Then ShowHelp = True
 
           If ShowHelp = True Then
