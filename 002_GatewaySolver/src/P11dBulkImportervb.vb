@@ -677,7 +677,9 @@ Public Class P11dBulkImportervb
 
   Private Sub P11dBulkImportervb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     ' Scales the form by screen DPI relative to 96. At 144 DPI the factor is 1.5.
-    Me.Scale(CreateGraphics.DpiX / 96.0F)
+    Using g As Graphics = CreateGraphics()
+      Me.Scale(g.DpiX / 96.0F)
+    End Using
     txtPeriodEnd.Text = CurrentIRPeriod(Now)
 
   End Sub
@@ -996,6 +998,7 @@ Public Class P11dBulkImportervb
         ErrorsFromHMRC.ShowDialog()
 
       End If
+      ErrorsFromHMRC.Dispose()
       ErrorsFromHMRC = Nothing
 
     End If
