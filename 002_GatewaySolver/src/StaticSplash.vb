@@ -16,6 +16,7 @@ Public NotInheritable Class StaticSplash
                 ' Scales the form and its controls by the screen DPI over 96, so at 144 DPI every
                 ' size grows by 1.5.
                 Scale(g.DpiX / 96)
+                g.Dispose()
 
                 gLicensedOK = UpdateCheck.OnlineAccountCheck(True)
 
