@@ -724,7 +724,10 @@ Module GatewayHelp
                 Dim menu = window.Menu.Handle
                 ' The glyph edge scales with DPI and never drops below 16. For example, 144 DPI
                 ' gives 16 × 144 / 96 = 24, and 72 DPI gives 12, which is raised to 16.
-                Dim edge As Integer = Math.Max(16, CInt(16 * window.CreateGraphics().DpiX / 96.0))
+                Dim edge As Integer
+                Using g = window.CreateGraphics()
+                    edge = Math.Max(16, CInt(16 * g.DpiX / 96.0))
+                End Using
 
                 If active IsNot Nothing AndAlso active.Key = key AndAlso active.Edge = edge Then
                     ' The asset for this window and target size is already
