@@ -18,7 +18,7 @@ Public Class P11dBulkImportervb
   Dim m_P11dDataset As New P11DP11D_b_Dataset
   ''' <summary>
   ''' When True, PollRow moves on to the next employer after a success or an error, and the timer
-  ''' tick picks its row by m_CurrentEmployerRowCounter instead of by the grid selection.
+  ''' tick picks its row by m_CurrentEmployerRowCounter instead of the employer transmitted last.
   ''' </summary>
   Dim m_TransmitAllRows As Boolean = False
   ''' <summary>
@@ -776,8 +776,8 @@ Public Class P11dBulkImportervb
   ''' <remarks></remarks>
   Private Sub btnTransmitAll_Click(sender As Object, e As EventArgs) Handles btnTransmitAll.Click
     m_TransmitAllRows = True
-    ' Batch mode starts reading rows at index 0 of the Employer table, whichever row go()
-    ' transmits first.
+    ' Batch mode starts reading rows at index 0 of the Employer table, and go() transmits that
+    ' row first.
     m_CurrentEmployerRowCounter = 0
     go()
   End Sub
@@ -795,7 +795,12 @@ Public Class P11dBulkImportervb
       End If
 
 
-      Dim EmployerRowCurr As P11DP11D_b_Dataset.EmployerRow = GetSelectedEmployerDataRowFromEmployerGrid(Me.dgvCompany)
+      Dim EmployerRowCurr As P11DP11D_b_Dataset.EmployerRow
+      If m_TransmitAllRows Then
+        EmployerRowCurr = m_P11dDataset.Employer.Item(CInt(m_CurrentEmployerRowCounter))
+      Else
+        EmployerRowCurr = GetSelectedEmployerDataRowFromEmployerGrid(Me.dgvCompany)
+      End If
 
       TransmitP11(EmployerRowCurr)
 
@@ -846,8 +851,8 @@ Public Class P11dBulkImportervb
     Try
       Me.Cursor = Cursors.WaitCursor
 
-      ' PollRow uses this ID to find the grid row to mark as successful. It always refers to the
-      ' employer transmitted last.
+      ' The tick handler uses this ID in single mode to find the employer to poll. It always
+      ' refers to the employer transmitted last.
       m_CurrentP11Employer_ID = EmployerRow.CompanyID
       LogLineToScreenAndFile("Transmitting P11 EXB for: " & EmployerRow.EmployerName_1 & " [" & EmployerRow.CompanyID & "]")
       retString = transmitter.sendMessage(MessageText)
@@ -866,7 +871,9 @@ Public Class P11dBulkImportervb
       ' An empty string comes back when the response carries an error or has no CorrelationID.
       ' Later polls use whatever value is stored here.
       EmployerRow.CORRELATION_ID = ReadResponseCorrelationID(retString, EmployerRow)
-      EmployerRow.SUBMISSION_STATUS = "Transmitted to Gateway at " & Now()
+      If EmployerRow.CORRELATION_ID <> "" Then
+        EmployerRow.SUBMISSION_STATUS = "Transmitted to Gateway at " & Now()
+      End If
 
       ' Start polling for the response to this transmission
       timer_Poll.Enabled = True
@@ -1110,11 +1117,11 @@ Public Class P11dBulkImportervb
 
       End If
 
-      ' Matches on m_CurrentP11Employer_ID, the employer transmitted last, not on the row passed
-      ' in. A manual poll of another employer therefore marks that last-transmitted row.
+      ' Matches on the CompanyID of the row passed in, so a manual poll marks the employer it
+      ' polled.
       For i As Integer = 0 To Me.dgvCompany.Rows.Count - 1
 
-        If Me.dgvCompany.Rows(i).Cells("CompanyID").Value = m_CurrentP11Employer_ID Then
+        If Me.dgvCompany.Rows(i).Cells("CompanyID").Value = currentEmployerRow.CompanyID Then
           Me.dgvCompany.Rows(i).Cells("SUBMISSION_STATUS").Value = "SUCCESS: " + readSuccess
           FilingResultAppearance.ApplyAcceptedImport(Me.dgvCompany.Rows(i))
           Exit For
@@ -1168,9 +1175,17 @@ Public Class P11dBulkImportervb
 
 
     If m_TransmitAllRows = False Then
-      ' Single mode reads the grid selection on every tick, so selecting another employer during
-      ' polling switches which row is polled.
-      CurrentEmployerRow = GetSelectedEmployerDataRowFromEmployerGrid(Me.dgvCompany)
+      ' Single mode polls the employer transmitted last, whatever row is selected in the grid.
+      For Each RowEmployer As P11DP11D_b_Dataset.EmployerRow In m_P11dDataset.Employer.Rows
+        If RowEmployer.CompanyID = m_CurrentP11Employer_ID Then
+          CurrentEmployerRow = RowEmployer
+          Exit For
+        End If
+      Next
+      If CurrentEmployerRow Is Nothing Then
+        timer_Poll.Stop()
+        Return
+      End If
       Dim success As String = CurrentEmployerRow.CORRELATION_ID
 
     Else
@@ -1251,7 +1266,13 @@ Public Class P11dBulkImportervb
     If m_CurrentEmployerRowCounter < m_P11dDataset.Employer.Rows.Count Then
 
       Dim currentEmployerRow As P11DP11D_b_Dataset.EmployerRow = CType(m_P11dDataset.Employer.Rows(CInt(m_CurrentEmployerRowCounter)), P11DP11D_b_Dataset.EmployerRow)
-      TransmitP11(currentEmployerRow)
+      Try
+        TransmitP11(currentEmployerRow)
+      Catch ex As Exception
+        timer_Poll.Enabled = False
+        LogLineToScreenAndFile("ERROR: An error occurred during the preparation or transmission of the next P11 Return. Stopping all activity. The error is: " & ex.Message)
+        ReportException(ex)
+      End Try
     Else
 
       ' Nothing here stops the timer. If it is still enabled, the next tick sees the counter at
@@ -1266,12 +1287,13 @@ Public Class P11dBulkImportervb
   ''' <remarks></remarks>
   Private Sub btnSendAllMessages_Click(sender As Object, e As EventArgs) Handles btnSendAllMessages.Click
     ' Every employer is sent in one loop. Each call resets the attempts countdown and
-    ' m_CurrentP11Employer_ID, so afterwards the timer runs in batch mode from whatever
-    ' m_CurrentEmployerRowCounter already holds.
+    ' m_CurrentP11Employer_ID and enables the timer, which is disabled again straight after, so no
+    ' polling runs.
     If ESSMessage(DialogType.YesConfirm, "Send all messages. Are you sure?", "This facility will loop through all of your employers and construct the P11d/P11d(b) messages for them and transmit them in bulk. It will NOT poll for a response from the Gateway", DialogImage.Asterisk, "", "") = DialogResult.Yes Then
       For Each currentEmployerRow As P11DP11D_b_Dataset.EmployerRow In m_P11dDataset.Employer.Rows
         m_TransmitAllRows = True
         TransmitP11(currentEmployerRow)
+        timer_Poll.Enabled = False
       Next
     End If
   End Sub
@@ -1302,10 +1324,10 @@ Public Class P11dBulkImportervb
           ' and is skipped by the check above.
           If selectedRow.Cells("CORRELATION_ID").Value = P11dRow.CORRELATION_ID Then
             LogLineToScreenAndFile("Manually checking for a response from the Gateway for " & P11dRow.EmployerName_1)
-            ' Only rows whose status already contains ERROR or SUCCESS are polled. Rows still
-            ' waiting on a first response are skipped.
-            If selectedRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("ERROR") _
-              Or selectedRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("SUCCESS") Then
+            ' Only rows whose status contains neither ERROR nor SUCCESS are polled. Rows already
+            ' finished are skipped.
+            If Not (selectedRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("ERROR") _
+              Or selectedRow.Cells("SUBMISSION_STATUS").Value.ToString.ToUpper.Contains("SUCCESS")) Then
               ' The status is overwritten before the poll. Each poll here also uses up one attempt
               ' from the shared m_PollAttemptsLeft countdown.
               selectedRow.Cells("SUBMISSION_STATUS").Value = "Last polled at " & Now
