@@ -107,7 +107,7 @@ Public Class PAYE_EOY2012Return
         Get
             ' The getter reads GatewayTest from the current MessageDetails, so its value follows
             ' whichever MessageDetails object the instance holds at the time.
-            Return Me.MessageDetails.GatewayTest
+            Return Not String.IsNullOrEmpty(Me.MessageDetails.GatewayTest) AndAlso CBool(Me.MessageDetails.GatewayTest)
         End Get
         Set(ByVal value As Boolean)
             ' True stores 1 and False stores Nothing. SetMessageDetails sets this property again

@@ -98,7 +98,7 @@ Public Class PAYE_MOVReturn
     ''' </summary>
     Public Property GatewayTest() As Boolean
         Get
-            Return MessageDetails.GatewayTest
+            Return Not String.IsNullOrEmpty(MessageDetails.GatewayTest) AndAlso CBool(MessageDetails.GatewayTest)
         End Get
         Set(ByVal value As Boolean)
             If value = True Then
