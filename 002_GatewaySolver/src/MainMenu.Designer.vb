@@ -58,7 +58,7 @@ Partial Class MainMenu
         Me.RibbonBar1.AutoOverflowEnabled = True
         Me.RibbonBar1.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar1.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.RibbonBar1.ContainerControlProczenreMexKey = True
+        Me.RibbonBar1.ContainerControlProcessDialogKey = True
         Me.RibbonBar1.Controls.Add(Me.RibbonBar5)
         Me.RibbonBar1.Controls.Add(Me.RibbonBar4)
         Me.RibbonBar1.Controls.Add(Me.LinkLabel1)
@@ -81,7 +81,7 @@ Partial Class MainMenu
         Me.RibbonBar5.AutoOverflowEnabled = True
         Me.RibbonBar5.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar5.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.RibbonBar5.ContainerControlProczenreMexKey = True
+        Me.RibbonBar5.ContainerControlProcessDialogKey = True
         Me.RibbonBar5.DragDropSupport = True
         Me.RibbonBar5.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.RibbonBar5.HorizontalItemAlignment = DevComponents.DotNetBar.eHorizontalItemsAlignment.Center
@@ -116,7 +116,7 @@ Partial Class MainMenu
         Me.RibbonBar4.AutoOverflowEnabled = True
         Me.RibbonBar4.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar4.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.RibbonBar4.ContainerControlProczenreMexKey = True
+        Me.RibbonBar4.ContainerControlProcessDialogKey = True
         Me.RibbonBar4.DragDropSupport = True
         Me.RibbonBar4.HorizontalItemAlignment = DevComponents.DotNetBar.eHorizontalItemsAlignment.Center
         Me.RibbonBar4.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnP35, Me.btnP11D, Me.btnP45P46, Me.btnRTI, Me.btnNVR})
@@ -188,7 +188,7 @@ Partial Class MainMenu
         Me.btnConfiguration.AutoOverflowEnabled = True
         Me.btnConfiguration.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.btnConfiguration.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.btnConfiguration.ContainerControlProczenreMexKey = True
+        Me.btnConfiguration.ContainerControlProcessDialogKey = True
         Me.btnConfiguration.DragDropSupport = True
         Me.btnConfiguration.HorizontalItemAlignment = DevComponents.DotNetBar.eHorizontalItemsAlignment.Center
         Me.btnConfiguration.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnOptions, Me.btnViewHMRCMessageQueue, Me.btnMyAccount})
@@ -228,7 +228,7 @@ Partial Class MainMenu
         Me.RibbonBar2.AutoOverflowEnabled = True
         Me.RibbonBar2.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar2.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.RibbonBar2.ContainerControlProczenreMexKey = True
+        Me.RibbonBar2.ContainerControlProcessDialogKey = True
         Me.RibbonBar2.DragDropSupport = True
         Me.RibbonBar2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.RibbonBar2.HorizontalItemAlignment = DevComponents.DotNetBar.eHorizontalItemsAlignment.Center
@@ -264,7 +264,7 @@ Partial Class MainMenu
         Me.RibbonBar3.AutoOverflowEnabled = True
         Me.RibbonBar3.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar3.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.RibbonBar3.ContainerControlProczenreMexKey = True
+        Me.RibbonBar3.ContainerControlProcessDialogKey = True
         Me.RibbonBar3.DragDropSupport = True
         Me.RibbonBar3.HorizontalItemAlignment = DevComponents.DotNetBar.eHorizontalItemsAlignment.Center
         Me.RibbonBar3.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnAboutAndRegistration, Me.btnSendFeedback, Me.btnOnlineHelpdesk, Me.btnGetHelp})

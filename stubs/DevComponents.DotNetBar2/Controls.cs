@@ -138,7 +138,7 @@ namespace DevComponents.DotNetBar
         public ElementStyle BackgroundMouseOverStyle { get; } = new ElementStyle();
         public ElementStyle TitleStyle { get; } = new ElementStyle();
         public ElementStyle TitleStyleMouseOver { get; } = new ElementStyle();
-        public bool ContainerControlProczenreMexKey { get; set; }
+        public bool ContainerControlProcessDialogKey { get; set; }
         public bool DragDropSupport { get; set; }
         public eHorizontalItemsAlignment HorizontalItemAlignment { get; set; }
         public string LicenseKey { get; set; }
