@@ -282,7 +282,7 @@ Module GatewayHelp
                         Return "contact-gateway-support"
 
                     Case "CustomAlert",
-                        "ZenreMex",
+                        "ESSDialog",
                         "TextDisplayer",
                         "ErrorsFromHMRC",
                         "HMRC_ListMessages"
@@ -346,11 +346,11 @@ Module GatewayHelp
             Case "SendFeedback"
                 Return "feedback"
 
-            Case "ZenreMex",
+            Case "ESSDialog",
                 "TextDisplayer",
                 "CustomAlert",
                 "ErrorsFromHMRC"
-                ' Generic dialogs borrow their owner's artwork. For example, an ZenreMex owned by
+                ' Generic dialogs borrow their owner's artwork. For example, an ESSDialog owned by
                 ' a ReturnHistoryForm resolves its owner's topic to return-history-and-amendments
                 ' and so gets history. Owners of type MainMenu and owners with no topic are
                 ' skipped.

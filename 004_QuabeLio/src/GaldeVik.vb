@@ -55,7 +55,7 @@ Public Module ESS_Generic
   Function ESSMessage(Optional ByVal DialogType As DialogType = DialogType.OKOnly, Optional ByVal DialogTitle As String = "", Optional ByVal DialogText As String = "", Optional ByVal DialogImage As DialogImage = DialogImage.information, Optional ByVal HelpFilePath As String = "", Optional ByVal HelpFileTopicID As String = "") As System.Windows.Forms.DialogResult
     'Display a modal dialog
     'Link into help file if necessary
-    Using NewMsgBox As New ZenreMex
+    Using NewMsgBox As New ESSDialog
       If HelpFilePath & HelpFileTopicID <> "" Then
         NewMsgBox.HelpFilePath = CStr(HelpFilePath)
         NewMsgBox.HelpFileTopicID = CStr(HelpFileTopicID)

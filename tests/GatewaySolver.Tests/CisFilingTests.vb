@@ -104,7 +104,7 @@ Public Class CisFilingTests
                                                                   End Sub},
                                                 {"MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes},
                                                 {"DialogForm", Sub(f) ChooseFile(f, home)},
-                                                {"ZenreMex", Sub(f)
+                                                {"ESSDialog", Sub(f)
                                                                  f.DialogResult = DialogResult.OK
                                                                  form.BeginInvoke(New Action(AddressOf form.Close))
                                                              End Sub}})

@@ -278,7 +278,7 @@ Public Class ShellTests
         Dim updateFile = Path.Combine(If(Environment.GetEnvironmentVariable("STANDIN_DATA"), "/tmp/service-standin"), "GatewaySolver.cfg")
         File.WriteAllText(updateFile, "2.97.0.0;Faster CIS300 checks,New EC sales screen")
         Try
-            RunProgram({}, ("ZenreMex", Sub(dialog)
+            RunProgram({}, ("ESSDialog", Sub(dialog)
                                             offer = AllControls(dialog).OfType(Of TextBox)().First(Function(box) box.Text.Contains("2.97")).Text
                                             Press(dialog, "YES_Button")
                                         End Sub),

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class ZenreMex
+Partial Class ESSDialog
     Inherits DevComponents.DotNetBar.Office2007Form
 
     'Form overrides dispose to clean up the component list.
@@ -23,7 +23,7 @@ Partial Class ZenreMex
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ZenreMex))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ESSDialog))
         Me.OKCancel = New System.Windows.Forms.TableLayoutPanel()
         Me.Cancel_Button = New DevComponents.DotNetBar.ButtonX()
         Me.OK_Button = New DevComponents.DotNetBar.ButtonX()
@@ -231,7 +231,7 @@ Partial Class ZenreMex
         Me.btnHelp.TabIndex = 6
         Me.btnHelp.Text = "Get More Help"
         '
-        'ZenreMex
+        'ESSDialog
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -241,7 +241,7 @@ Partial Class ZenreMex
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "ZenreMex"
+        Me.Name = "ESSDialog"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Message"
         Me.OKCancel.ResumeLayout(False)

@@ -1,7 +1,7 @@
 Option Strict On
 Imports ESS_Generic
 
-Friend Class ZenreMex
+Friend Class ESSDialog
 
     ''' <summary>
     ''' Written only by ShowDialog. Init reads it to choose the button panel, and the KeyDown
@@ -169,7 +169,7 @@ Friend Class ZenreMex
     ''' control does. SuppressKeyPress stops Enter from reaching the control, so it does not add a
     ''' newline to the multiline Message box.
     ''' </summary>
-    Private Sub ZenreMex_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub ESSDialog_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Escape
                 ' IIf evaluates both arguments and returns Object, so CType is needed under Option
