@@ -138,7 +138,7 @@ Public Class PackageTests
 
     <Fact>
     Public Sub SetupUpdatesAndRestoresTheFolderThroughItsDialog()
-        Dim setup = Assembly.LoadFrom(Packaged("005_part/src/bin/Release/net48/Setup.exe"))
+        Dim setup = Assembly.LoadFrom(Packaged("Setup/bin/Release/net48/Setup.exe"))
         Dim folder = Baseline()
         Dim update = RunSetup(setup, 0, "Update", folder)
         Assert.True(update.Code = 0, String.Join(" | ", update.Messages))
@@ -150,7 +150,7 @@ Public Class PackageTests
 
     <Fact>
     Public Sub SetupInstallsIntoAnEmptyProgramFilesFolderThroughItsDialogOnce()
-        Dim setup = Assembly.LoadFrom(Packaged("005_part/src/bin/Release/net48/Setup.exe"))
+        Dim setup = Assembly.LoadFrom(Packaged("Setup/bin/Release/net48/Setup.exe"))
         Dim folder = Path.Combine(ProgramFiles, "WelbeMex", "Gateway Solver")
         Dim install = RunSetup(setup, 1, "Install", folder)
         Assert.True(install.Code = 0, String.Join(" | ", install.Messages))
