@@ -860,9 +860,8 @@ Public Class P35andP14BulkImporter
     ''' <summary>
     ''' Shared start for both transmit buttons. It checks for a connection, then sends the selected
     ''' P35 row, or the first table row in transmit-all mode. In that mode only this first row is
-    ''' sent here, and later rows are sent from
-    ''' the timer tick through TransmitNextP35Row. Exiting inside Try still runs Finally, so the
-    ''' cursor is restored.
+    ''' sent here, and later rows are sent from the timer tick through TransmitNextP35Row. Exiting
+    ''' inside Try still runs Finally, so the cursor is restored.
     ''' </summary>
     Private Sub go()
         Try
