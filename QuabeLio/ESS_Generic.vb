@@ -132,7 +132,7 @@ Public Module ESS_Generic
     If IsOnline() = False Then Return False
 
     'URL for version checking
-    Dim UrlCfgFile As String = "http://www.vendor.example/files/update_check/" & ProductName & ".cfg"
+    Dim UrlCfgFile As String = "https://www.vendor.example/files/update_check/" & ProductName & ".cfg"
     Dim TempCfg As String = My.Computer.FileSystem.GetTempFileName
     Dim NewFileAvailable As Boolean = False
 
@@ -180,8 +180,8 @@ Public Module ESS_Generic
 
               'OPEN WEB BROWSER WITH URL OF PRODUCT FOR UPGRADE
               Select Case ProductName
-                Case "Gateway Solver" : System.Diagnostics.Process.Start("http://download.vendor.example/SetupGatewaySolver.exe")
-                Case "ReceiptAgent" : System.Diagnostics.Process.Start("http://download.vendor.example/SetupReceiptAgent.exe")
+                Case "Gateway Solver" : System.Diagnostics.Process.Start("https://download.vendor.example/SetupGatewaySolver.exe")
+                Case "ReceiptAgent" : System.Diagnostics.Process.Start("https://download.vendor.example/SetupReceiptAgent.exe")
               End Select
             End If
 
