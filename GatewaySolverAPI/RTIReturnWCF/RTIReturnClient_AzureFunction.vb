@@ -124,12 +124,13 @@ Public Class RTIReturnClient_AzureFunction
         }
 
         Dim payloadJson As String = JsonConvert.SerializeObject(payloadObj)
-        Dim content As New StringContent(payloadJson, Encoding.UTF8, "application/json")
 
         Try
-            ' The same content object and URL are reused by every attempt that RetryHelper makes.
+            ' The same body and URL are sent by every attempt that RetryHelper makes, each in new
+            ' content, since HttpClient disposes the content it has sent.
             Return Await GatewaySolverAPI.RetryHelper.ExecuteWithRetryAsync(Of String)(
             Async Function()
+                Dim content As New StringContent(payloadJson, Encoding.UTF8, "application/json")
                 Dim response As HttpResponseMessage = Await httpClient.PostAsync(functionUrl, content).ConfigureAwait(False)
                 ' A non-success status throws here, which lets RetryHelper treat it as a failed
                 ' attempt rather than returning the error body.
@@ -175,11 +176,11 @@ Public Class RTIReturnClient_AzureFunction
         }
 
         Dim payloadJson As String = JsonConvert.SerializeObject(payloadObj)
-        Dim content As New StringContent(payloadJson, Encoding.UTF8, "application/json")
 
         Try
             Return Await GatewaySolverAPI.RetryHelper.ExecuteWithRetryAsync(Of String)(
             Async Function()
+                Dim content As New StringContent(payloadJson, Encoding.UTF8, "application/json")
                 Dim response As HttpResponseMessage = Await httpClient.PostAsync(functionUrl, content).ConfigureAwait(False)
                 response.EnsureSuccessStatusCode()
                 Dim responseString As String = Await response.Content.ReadAsStringAsync().ConfigureAwait(False)
