@@ -144,7 +144,7 @@ Partial Class P35andP14BulkImporter
         Me.chkUseCompanyTaxOfficeReferenceAndNumber.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.BalloonTip1.SetBalloonCaption(Me.chkUseCompanyTaxOfficeReferenceAndNumber, "Use Tax Office Number and Reference of each company")
         Me.BalloonTip1.SetBalloonText(Me.chkUseCompanyTaxOfficeReferenceAndNumber, resources.GetString("chkUseCompanyTaxOfficeReferenceAndNumber.BalloonText"))
-        Me.chkUseCompanyTaxOfficeReferenceAndNumber.Checked = My.MySettings.Default.UnattendedOperation
+        Me.chkUseCompanyTaxOfficeReferenceAndNumber.Checked = False
         Me.chkUseCompanyTaxOfficeReferenceAndNumber.Location = New System.Drawing.Point(155, 19)
         Me.chkUseCompanyTaxOfficeReferenceAndNumber.Name = "chkUseCompanyTaxOfficeReferenceAndNumber"
         Me.chkUseCompanyTaxOfficeReferenceAndNumber.Size = New System.Drawing.Size(303, 20)
