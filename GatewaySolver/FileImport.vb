@@ -309,11 +309,9 @@ Public Class FileImport
                                 .TaxDeductedOrRefunded = CDec(FindField("68", headerRow, fields))
                             End If
 
-                            ' By the time this line runs, 41A has already been converted for
-                            ' FiguresToDate.TaxablePay, so the test always passes and the same
-                            ' number lands in both places.
-                            If FindField("41A", headerRow, fields) <> "" Then
-                                .TaxablePay = CDec(FindField("41A", headerRow, fields))
+                            ' 57 is this period's taxable pay; 41A above is the figure to date.
+                            If FindField("57", headerRow, fields) <> "" Then
+                                .TaxablePay = CDec(FindField("57", headerRow, fields))
                             End If
 
                             If FindField("44", headerRow, fields) <> "" Then
@@ -646,9 +644,9 @@ Public Class FileImport
                             .ExpensesVouchersOrBenefitsFromOthers = (FindField("112", headerRow, fields).ToUpper = "Y")
                             .FreeOfTaxPaymentsMadeToEmployee = (FindField("111", headerRow, fields).ToUpper = "Y")
                             .P11DFormsDue = (FindField("115", headerRow, fields).ToUpper = "Y")
-                            .PayToSomeoneElse = (FindField("112", headerRow, fields).ToUpper = "Y")
+                            .PayToSomeoneElse = (FindField("114", headerRow, fields).ToUpper = "Y")
                             .PersonEmployedOutsideUKWorkedFor30DaysOrMore = (FindField("113", headerRow, fields).ToUpper = "Y")
-                            .ServiceCompany = (FindField("117", headerRow, fields).ToUpper = "Y")
+                            .ServiceCompany = (FindField("116", headerRow, fields).ToUpper = "Y")
                         End With
                     End If
 
@@ -856,9 +854,9 @@ Public Class FileImport
                             .ExpensesVouchersOrBenefitsFromOthers = (FindField("112", headerRow, fields).ToUpper = "Y")
                             .FreeOfTaxPaymentsMadeToEmployee = (FindField("111", headerRow, fields).ToUpper = "Y")
                             .P11DFormsDue = (FindField("115", headerRow, fields).ToUpper = "Y")
-                            .PayToSomeoneElse = (FindField("112", headerRow, fields).ToUpper = "Y")
+                            .PayToSomeoneElse = (FindField("114", headerRow, fields).ToUpper = "Y")
                             .PersonEmployedOutsideUKWorkedFor30DaysOrMore = (FindField("113", headerRow, fields).ToUpper = "Y")
-                            .ServiceCompany = (FindField("117", headerRow, fields).ToUpper = "Y")
+                            .ServiceCompany = (FindField("116", headerRow, fields).ToUpper = "Y")
                         End With
                     End If
 
