@@ -555,8 +555,7 @@ Public Class P45P46BulkImporter
                             .JobTitle = csv(16)
                             .StartDate = csv(17)
                             .TaxCodeInUse = csv(18)
-                            ' Field 19 is not read; the student loan indicator and the statement
-                            ' letter come from fields 20 and 21.
+                            .TaxCodeInUse_Week1Month1Indicator = csv(19)
                             .StudentLoanIndicator = csv(20)
                             .StatementLetter = csv(21)
 

@@ -544,7 +544,7 @@ Public Class PAYE_MOVReturn
                 End If
                 .TaxCodeInUse = New mov_TaxCodeStructure
                 With .TaxCodeInUse
-                    If P46Row.TaxCodeInUse <> "" Then
+                    If P46Row.TaxCodeInUse_Week1Month1Indicator.ToUpper = "YES" Then
                         .Week1Month1Indicator = mov_TaxCodeStructureWeek1Month1Indicator.X
                         .Week1Month1IndicatorSpecified = True
                     End If

@@ -325,6 +325,7 @@ Partial Public Class PAYE_MOV_Dataset
         Friend columnJobTitle As Global.System.Data.DataColumn
         Friend columnStartDate As Global.System.Data.DataColumn
         Friend columnTaxCodeInUse As Global.System.Data.DataColumn
+        Friend columnTaxCodeInUse_Week1Month1Indicator As Global.System.Data.DataColumn
         Friend columnStudentLoanIndicator As Global.System.Data.DataColumn
         Friend columnStatementLetter As Global.System.Data.DataColumn
         
@@ -365,6 +366,7 @@ Partial Public Class PAYE_MOV_Dataset
             Me.columnJobTitle = MyBase.Columns.Add("JobTitle", GetType(String))
             Me.columnStartDate = MyBase.Columns.Add("StartDate", GetType(String))
             Me.columnTaxCodeInUse = MyBase.Columns.Add("TaxCodeInUse", GetType(String))
+            Me.columnTaxCodeInUse_Week1Month1Indicator = MyBase.Columns.Add("TaxCodeInUse_Week1Month1Indicator", GetType(String))
             Me.columnStudentLoanIndicator = MyBase.Columns.Add("StudentLoanIndicator", GetType(String))
             Me.columnStatementLetter = MyBase.Columns.Add("StatementLetter", GetType(String))
             Me.Constraints.Add(New Global.System.Data.UniqueConstraint("Constraint1", New Global.System.Data.DataColumn() {Me.columnID}, true))
@@ -1177,6 +1179,15 @@ Partial Public Class PAYE_MOV_Dataset
             End Get
             Set
                 Me(Me.tableP46.columnTaxCodeInUse) = value
+            End Set
+        End Property
+        
+        Public Property TaxCodeInUse_Week1Month1Indicator() As String
+            Get
+                Return If(Me.IsNull(Me.tableP46.columnTaxCodeInUse_Week1Month1Indicator), String.Empty, CType(Me(Me.tableP46.columnTaxCodeInUse_Week1Month1Indicator),String))
+            End Get
+            Set
+                Me(Me.tableP46.columnTaxCodeInUse_Week1Month1Indicator) = value
             End Set
         End Property
         
